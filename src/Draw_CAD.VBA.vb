@@ -72,7 +72,7 @@ Partial Module Draw_CAD_VBA
                     ' Weights 1, 3 and 5 give each mix of set cells its own sum. For example,
                     ' layer and colour set with linetype left current gives 1 + 3 = 4.
                     Select Case Longs1 + Longs2 + Longs3
-                        Case 1, 2, 4, 9
+                        Case 1, 6, 4, 9
                             NonLay = .DataGridView4.Item(0, 0).Value
                     End Select
 
@@ -111,7 +111,7 @@ Partial Module Draw_CAD_VBA
                     End If
 
                     Select Case Longs1 + Longs2 + Longs3
-                        Case 1, 2, 4, 9
+                        Case 1, 6, 4, 9
                             NonText = .DataGridView4.Item(0, 1).Value
                     End Select
 

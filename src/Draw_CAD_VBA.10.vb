@@ -35,7 +35,7 @@ Partial Module Draw_CAD_VBA
                     ' Weights 1, 3 and 5 give every mix of layer, colour and linetype its own sum,
                     ' e.g. colour plus linetype is 3 + 5 = 8 and all three is 9.
                     PtCGChk_all = PtCGchk1 + PtCGchk2 + PtCGchk3
-                    If PtCGChk_all = 1 Or PtCGChk_all = 2 Or PtCGChk_all = 4 Or PtCGChk_all = 9 Then
+                    If PtCGChk_all = 1 Or PtCGChk_all = 6 Or PtCGChk_all = 4 Or PtCGChk_all = 9 Then
                         LayerName = .DataGridView4.Item(0, 0).Value
                     End If
 
@@ -75,7 +75,7 @@ Partial Module Draw_CAD_VBA
                     End If
                 End If
 
-                Dim ChkTxtstyle As Double = GetTxtH(TxtStyle)
+                Call GetTxtH(TxtStyle)
 
                 ' A non-zero fixed style height stops the run before any label is drawn.
                 If ChkTxtH <> 0 Then

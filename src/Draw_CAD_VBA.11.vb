@@ -64,7 +64,7 @@ Partial Module Draw_CAD_VBA
                     Dim d As Integer = a + b + c
 
                     ' The layer name is taken only for the sums listed.
-                    If d = 1 Or d = 2 Or d = 4 Or d = 9 Then
+                    If d = 1 Or d = 6 Or d = 4 Or d = 9 Then
                         TxtLayer = .DataGridView4.Item(0, 2).Value
                     End If
 
@@ -361,7 +361,7 @@ Partial Module Draw_CAD_VBA
 
                 Dim d As Integer = a + b + c
 
-                If d = 1 Or d = 2 Or d = 4 Or d = 9 Then
+                If d = 1 Or d = 6 Or d = 4 Or d = 9 Then
                     TxtLayer = .DataGridView4.Item(0, 3).Value
                 End If
 

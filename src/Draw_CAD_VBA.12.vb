@@ -45,7 +45,7 @@ Partial Module Draw_CAD_VBA
                     ' different sum; for example, layer plus colour gives 4 and all three give 9.
                     Dim Dindexvalue As Integer = LayerData + ColorData + SenData '-------追加
 
-                    If Dindexvalue = 1 Or Dindexvalue = 2 Or Dindexvalue = 4 Or Dindexvalue = 9 Then '-------追加
+                    If Dindexvalue = 1 Or Dindexvalue = 6 Or Dindexvalue = 4 Or Dindexvalue = 9 Then '-------追加
                         w_color = CStr(.DataGridView4.Item(0, 6).Value)
                     End If
 

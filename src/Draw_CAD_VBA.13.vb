@@ -47,7 +47,7 @@ Partial Module Draw_CAD_VBA
                     ' layer and colour set gives 1+3=4, and all three give 9.
                     Dim SEQ As Integer = lyr + Col + Lin
 
-                    If SEQ = 1 Or SEQ = 2 Or SEQ = 4 Or SEQ = 9 Then
+                    If SEQ = 1 Or SEQ = 6 Or SEQ = 4 Or SEQ = 9 Then
                         DistStr = .DataGridView4.Item(0, 7).Value
                     End If
                     ' Colour is taken for every sum that contains the 3: that is 3, 4, 8 and 9.
@@ -472,6 +472,147 @@ Partial Module Draw_CAD_VBA
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Builds the coordinate table of the points of the checked blocks (DrwPNo, each point once,
+    ''' in the order listed) and inserts it at a picked point, like All_XYhyu and Aria_XYhyu.
+    ''' Returns False when the item widths sum to 0, when the pick fails, or on error, and True
+    ''' otherwise.
+    ''' </summary>
+    Private Function Gai_XYhyu()
+        '　街区の座標値表作図関数
+
+        Dim orgLayer As String = ""
+        Dim orgColor As Integer = 0
+        Dim orgLType As String = ""  'ライン種類
+        Dim orgTableSG As String = ""  'テーブルスタイル
+
+        Try
+            With Form1
+
+                'オリジナル図面情報登録（一覧表の行）
+                If .CheckBox6.Checked = True Then
+                    Dim Lay As String = CStr(.DataGridView4.Item(0, 4).Value)
+                    Dim Col As String = CStr(.DataGridView4.Item(1, 4).Value)
+                    Dim LTy As String = CStr(.DataGridView4.Item(2, 4).Value)
+                    If Lay <> "現在画層" And Lay <> "" Then orgLayer = Lay
+                    If Col <> "現在色" And Col <> "" Then orgColor = SetColorIndex(Col)
+                    If LTy <> "現在線種" And LTy <> "" Then orgLType = LTy
+                End If
+
+                If .CheckBox7.Checked = True Then
+                    If .Combo_TableStyle.Text <> "現在表スタイル" And .Combo_TableStyle.Text <> "" Then
+                        orgTableSG = .Combo_TableStyle.Text
+                    End If
+                End If
+
+                '座標単位
+                Dim kW As Double = 1       '座標単位係数
+                If .RadioButton5.Checked = False Then kW = 0.001
+
+                Dim SCALE As Double = Val(.ComboBox1.Text)  '尺度係数
+                Dim colW As Double = Val(.ComboBox12.Text) * SCALE * kW 'テキスト幅
+                Dim rowH As Double = Val(.ComboBox13.Text) * SCALE * kW 'テキスト高さ
+
+                ' 項目: CheckBox1～5 が DataGridView1 の列 1～5、幅は TextBox2～6
+                Dim Chk() As Object = {.CheckBox1, .CheckBox2, .CheckBox3, .CheckBox4, .CheckBox5}
+                Dim Wid() As Object = {.TextBox2, .TextBox3, .TextBox4, .TextBox5, .TextBox6}
+                Dim Koumoku() As String = {"番号", "点名", "X座標", "Y座標", "Z座標"}
+                Dim s As Integer = 0  'カウンタ
+                Dim noc(0 To 4) As Integer  '座標値項目の列
+                Dim mD(0 To 4) As Double  '項目の幅
+                Dim WidSum As Double = 0
+                For k As Integer = 0 To 4
+                    If Chk(k).Checked = True Then
+                        mD(s) = Val(Wid(k).Text) * SCALE * kW
+                        WidSum += mD(s)
+                        noc(s) = k + 1
+                        s = s + 1
+                    End If
+                Next
+                ReDim Preserve mD(0 To s - 1)
+
+                '項目がすべて不使用ならば終了
+                If WidSum = 0 Then
+                    Return False
+                End If
+
+                Dim str_json As String = ""
+                If .ComboBox14.Text <> "無" Then
+                    If .CheckBox10.Checked = True Then
+                        str_json = "N" & .ComboBox14.Text
+                    Else
+                        str_json = "F" & .ComboBox14.Text
+                    End If
+                End If
+
+                ' チェックした街区の点番号（同じ番号は 1 回）。1 行目は項目名。
+                Dim PtNo() As String = DrwPNo.Split(",").Distinct().Where(Function(p) p <> "").ToArray()
+                Dim noRow As Integer = PtNo.Length + 1  '座標値行数
+                Dim HS(0 To noRow - 1) As Double
+                Dim HT(0 To noRow - 1, 0 To s - 1) As Object
+
+                For i As Integer = 0 To noRow - 1
+                    HS(i) = Math.Abs(colW)
+                    For z As Integer = 0 To s - 1
+                        If i = 0 Then
+                            HT(0, z) = Koumoku(noc(z) - 1)  '第1行目に項目名
+                        Else
+                            Dim f As Integer = SearchText(.DataGridView1, PtNo(i - 1), 1)
+                            Dim d_v As Object = .DataGridView1.Item(noc(z), f).Value
+                            If Not IsDBNull(d_v) AndAlso Not String.IsNullOrWhiteSpace(d_v) Then
+                                If noc(z) >= 3 And .ComboBox14.Text <> "無" Then  '座標,標高値
+                                    Dim tmp_d As Double = RoundVB(Val(d_v), Val(.ComboBox14.Text))
+                                    HT(i, z) = tmp_d.ToString(str_json)
+                                Else
+                                    HT(i, z) = CStr(d_v).Trim()
+                                End If
+                            End If
+                        End If
+                    Next
+                Next
+
+                Dim point As Double()
+                Try
+                    point = Adoc.Utility.GetPoint(, "挿入点を指定:")
+                Catch ex As Exception
+                    Return False
+                End Try
+
+                '座標値表作図
+                Dim WcsM(,) As Double = MyGetWcsMatrix()
+                Dim uscM(,) As Double = MyGetUcsMatrix()
+                Dim sPoint() As Double = {0, 0, 0}
+                Dim UcsMcheck As Boolean = .Check_Txt_Ucs.Checked AndAlso EqMatrix_4to4(WcsM, uscM) = False
+
+                Dim Acad_Table As Object
+                If UcsMcheck = False Then
+                    If ProcName = "bricscad" Then
+                        Acad_Table = AcadTable(sPoint, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
+                        TableObj_Change_InvUcsDirection(Acad_Table, point, 0, 0, WcsM, MyGetInvUcsMatrix())
+                    Else
+                        Acad_Table = AcadTable(point, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
+                    End If
+                Else
+                    If ProcName = "bricscad" Then
+                        Acad_Table = AcadTable(point, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
+                    Else
+                        Acad_Table = AcadTable(sPoint, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
+                        TableObj_Change_UcsDirection(Acad_Table, point, 0, 0, WcsM, uscM)
+                    End If
+                End If
+
+                Acad_Table = Nothing
+
+            End With
+
+            Gai_XYhyu = True
+        Catch ex As Exception
+            MessageBox.Show("表作図中にエラーが発生しました。", "表作図エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)    'エラーメッセージ表示
+            ErrNo = ErrNo + 1
+            Gai_XYhyu = False
+        End Try
+    End Function
 
 
 End Module

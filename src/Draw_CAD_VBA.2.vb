@@ -47,7 +47,7 @@ Partial Module Draw_CAD_VBA
                 Dim Layer_Color_Ltye = Layer_flag + Color_flag + Ltype_flag
                 ' Weights 1, 3 and 5 give each combination of set items a distinct sum, e.g. 4 is
                 ' layer and colour, 8 is colour and linetype, and 9 is all three.
-                If Layer_Color_Ltye = 1 Or Layer_Color_Ltye = 2 Or Layer_Color_Ltye = 4 Or Layer_Color_Ltye = 9 Then
+                If Layer_Color_Ltye = 1 Or Layer_Color_Ltye = 6 Or Layer_Color_Ltye = 4 Or Layer_Color_Ltye = 9 Then
                     A_Layer1 = F1.DataGridView4.Item(0, 1).Value
                 End If
 
@@ -225,7 +225,7 @@ Partial Module Draw_CAD_VBA
                 End If
 
                 Dim Layer_Color_Ltye = Layer_flag + Color_flag + Ltype_flag
-                If Layer_Color_Ltye = 1 Or Layer_Color_Ltye = 2 Or Layer_Color_Ltye = 4 Or Layer_Color_Ltye = 9 Then
+                If Layer_Color_Ltye = 1 Or Layer_Color_Ltye = 6 Or Layer_Color_Ltye = 4 Or Layer_Color_Ltye = 9 Then
                     A_Layer1 = F1.DataGridView4.Item(0, 3).Value
                 End If
 

@@ -26,7 +26,7 @@ Partial Module Draw_CAD_VBA
                     ' The weights 1, 3 and 5 give every combination of set fields its own sum,
                     ' e.g. layer and colour set = 1 + 3 = 4, all three = 9, none = 0.
                     Dim Ncout As Integer = Ncout_1 + Ncout_2 + Ncout_3
-                    If Ncout = 1 Or Ncout = 2 Or Ncout = 4 Or Ncout = 9 Then Lay_Name = .DataGridView4.Item(0, 0).Value
+                    If Ncout = 1 Or Ncout = 6 Or Ncout = 4 Or Ncout = 9 Then Lay_Name = .DataGridView4.Item(0, 0).Value
                     If Ncout = 3 OrElse Ncout = 4 OrElse Ncout = 8 OrElse Ncout = 9 Then Col_Index = Acad_Vba_Tool.SetColorIndex(.DataGridView4.Item(1, 0).Value.ToString)
                     If Ncout = 5 OrElse Ncout = 6 OrElse Ncout = 8 OrElse Ncout = 9 Then Ltp_Name = .DataGridView4.Item(2, 0).Value
                 End If

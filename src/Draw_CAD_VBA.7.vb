@@ -43,7 +43,7 @@ Partial Module Draw_CAD_VBA
                     Dim orgLType As String
 
                     Select Case ck
-                        Case 1, 2, 4, 9
+                        Case 1, 6, 4, 9
                             orgLayer = .DataGridView4.Item(0, 2).Value
                     End Select
 
@@ -368,7 +368,7 @@ Partial Module Draw_CAD_VBA
                     Dim ck As Integer = layer_ck + color_ck + ltype_ck
 
                     Select Case ck
-                        Case 1, 2, 4, 9
+                        Case 1, 6, 4, 9
                             orgLayer = .DataGridView4.Item(0, 4).Value
                     End Select
 

@@ -56,7 +56,7 @@ Partial Module Draw_CAD_VBA
                     ' linetype is 8 and all three are 9. This lets the checks below test the set
                     ' by value.
                     Process_NO = Dim1 + Dim2 + Dim3
-                    If Process_NO = 1 Or Process_NO = 2 Or Process_NO = 4 Or Process_NO = 9 Then
+                    If Process_NO = 1 Or Process_NO = 6 Or Process_NO = 4 Or Process_NO = 9 Then
                         mylayer = .DataGridView4.Item(0, 4).Value
                     End If
                     If Process_NO = 3 OrElse Process_NO = 4 OrElse Process_NO = 8 OrElse Process_NO = 9 Then

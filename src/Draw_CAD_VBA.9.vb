@@ -251,7 +251,7 @@ Partial Module Draw_CAD_VBA
                     ' The weights 1, 3 and 5 give a different sum for each set of filled cells.
                     ' For example, color plus linetype gives 3 + 5 = 8, and all three give 9.
                     Select Case T1 + T2 + T3
-                        Case 1, 2, 4, 9 : MySclL = .DataGridView4.Item(0, 1).Value
+                        Case 1, 6, 4, 9 : MySclL = .DataGridView4.Item(0, 1).Value
                     End Select
                     Select Case T1 + T2 + T3
                         Case 3, 4, 8, 9 : MyColorL = SetColorIndex(.DataGridView4.Item(1, 1).Value.ToString)

@@ -4,8 +4,6 @@ Imports System.Drawing
 
 Module Draw_CAD_VBA
 
-    Public ErrNo As Integer
-    Dim DrwPNo As String = ""       '図面上のプロット点名称
     Public NonNo As String = ""     '非表示点名称
     Public inputText As String = "T-"   'キー入力点名称
     Public Ti As Integer            'インデックス
@@ -324,7 +322,6 @@ Module Draw_CAD_VBA
         End Try
     End Sub
 
-    Dim ChkTxtH As Double
     ''' <summary>
     ''' TxtStyle is late-bound, so any object with a Height property is accepted. The value is kept
     ''' at module level in ChkTxtH.

@@ -1026,7 +1026,7 @@ Module FormSetVBA
         Dim fileName As String = Application.StartupPath & "\" & "MK_plotxy.ini" '-実行ファイルと同じディレクトリにあるiniファイルを読み込む
         If File.Exists(fileName) = True Then '-iniファイルが存在したら
             Dim StrSpl() As String
-            Dim myStreamReader As New System.IO.StreamReader(fileName, System.Text.Encoding.Default) '-読込
+            Dim myStreamReader As New System.IO.StreamReader(fileName, System.Text.Encoding.GetEncoding(932)) '-読込
             Dim i As Integer
 
             With Form1
@@ -1058,7 +1058,7 @@ Module FormSetVBA
         Dim fileName As String = Application.StartupPath & "\" & "MK_plotxy.ini" '-実行ファイルと同じディレクトリにあるiniファイルを読み込む
         If File.Exists(fileName) Then '-iniファイルが存在したら
             Dim StrSpl() As String
-            Dim myStreamReader As New StreamReader(fileName, System.Text.Encoding.Default) '-読込
+            Dim myStreamReader As New StreamReader(fileName, System.Text.Encoding.GetEncoding(932)) '-読込
             Dim i As Integer
             Dim Name1 As String
             Dim dgv As DataGridView

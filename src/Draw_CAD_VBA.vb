@@ -50,9 +50,9 @@ Module Draw_CAD_VBA
             Dgvrenzoku12.Items.Add("ByLayer")
             Dgvrenzoku12.Items.Add("ByBlock")
             For i = 1 To 255 Step 1
-                ' Colour numbers 1 to 255 are added as Integer items, not strings. A cell value
-                ' for one of these colours must be the same Integer to match an item.
-                Dgvrenzoku12.Items.Add(i)
+                ' Colour numbers 1 to 255 are added as strings, as LoadSS restores them, so the
+                ' cells compare with "現在色" like the other items.
+                Dgvrenzoku12.Items.Add(CStr(i))
             Next
 
             Dgvrenzoku12.DisplayStyleForCurrentCellOnly = True

@@ -64,6 +64,12 @@ Module TestKit
             Where(Function(v) v(0) = kind).ToList()
     End Function
 
+    ''' <summary>The drawing's entities of one type in drawing order, each its Property=value fields.</summary>
+    Function Entities(type As String) As List(Of Dictionary(Of String, String))
+        Return Records("ENTITY").Where(Function(v) v(2) = type).Select(
+            Function(v) v.Skip(3).ToDictionary(Function(p) p.Split("="c)(0), Function(p) p.Substring(p.IndexOf("="c) + 1))).ToList()
+    End Function
+
     ''' <summary>
     ''' Answers the next dialogs in order: a DialogResult closes a message box with it, a String
     ''' is typed into an input box before OK. A dialog beyond them is cancelled.

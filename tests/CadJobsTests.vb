@@ -179,7 +179,7 @@ Public Class CadJobsTests
     End Sub
 
     <Fact>
-    Sub LayerChoice_LayerWithLinetypeAndCurrentColourIsUsed()
+    Sub LayerChoice_LayerWithLinetypeAndCurrentColourIsUsedByPlotAndPick()
         Dim f = PlotForm()
         f.RadioButton14.Checked = True : f.RadioButton16.Checked = True : f.RadioButton8.Checked = True
         Drawing({"LAYER" & vbTab & "PTS", "LINETYPE" & vbTab & "DASHED"})
@@ -187,6 +187,10 @@ Public Class CadJobsTests
         f.DataGridView4.Item(0, 1).Value = "PTS"
         f.DataGridView4.Item(2, 1).Value = "DASHED"
         f.Button1.PerformClick()
+        File.WriteAllLines(PicksPath, {"5,5,0"})
+        Answer(DialogResult.OK, "9", "T-", "1")
+        f.Button2.PerformClick()
+        Assert.Equal(3, Entities("AcDbCircle").Count)
         Assert.All(Entities("AcDbCircle"), Sub(c) Assert.Equal({"PTS", "DASHED", "256"}, {c("Layer"), c("Linetype"), c("Color")}))
     End Sub
 

@@ -72,6 +72,22 @@ Public Class CadJobsTests
     End Sub
 
     <Fact>
+    Sub Plot_NamesFollowATurnedUcs()
+        Dim f = PlotForm()
+        f.RadioButton15.Checked = False : f.RadioButton16.Checked = True
+        f.ComboBox4.Text = "右"
+        f.Check_Txt_Ucs.Checked = True
+        Drawing({"VAR" & vbTab & "UCSXDIR" & vbTab & "0,1,0", "VAR" & vbTab & "UCSYDIR" & vbTab & "-1,0,0"})
+        f.Button1.PerformClick()
+        Dim center = Pt(Entities("AcDbCircle")(0)("Center"))
+        Dim name = Entities("AcDbText")(0)
+        Assert.Equal(Math.PI / 2, Pt(name("Rotation"))(0), 9)
+        Dim at = Pt(name("InsertionPoint"))
+        Assert.Equal(center(0), at(0), 6)
+        Assert.True(at(1) > center(1))
+    End Sub
+
+    <Fact>
     Sub PickPoints_RegistersTheSurveyCoordinatesOfThePlottedPlaces()
         Dim f = PlotForm()
         f.ComboBox14.Text = "3"
@@ -238,6 +254,20 @@ Public Class CadJobsTests
                       "使用する文字スタイルの高さの規定値が「2.5」です。" & vbCr & vbCr & "「0」以外では点名称は作図されません。"}, Shown)
         Assert.Empty(Entities("AcDbText"))
         Assert.Empty(Entities("AcDbTable"))
+    End Sub
+
+    <Fact>
+    Sub NoCad_TheUserIsToldAndNothingElseHappens()
+        Dim f = PlotForm()
+        ' A drawing the stand-in cannot read keeps it from starting, as when no CAD can be had.
+        Drawing({"NOT A RECORD"})
+        Answer()
+        f.Button1.PerformClick()
+        f.Button11.PerformClick()
+        Assert.Equal(2, Shown.Count)
+        Assert.All(Shown, Sub(s) Assert.StartsWith("CADが起動していないか、CADに接続できません。", s))
+        Assert.Equal({"NOT A RECORD"}, File.ReadAllLines(DrawingPath))
+        Assert.Equal("1000", f.Text_ZX.Text)
     End Sub
 
     <Fact>

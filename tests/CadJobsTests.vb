@@ -50,8 +50,9 @@ Public Class CadJobsTests
         Assert.Equal(0.25, Pt(circles(0)("Radius"))(0), 9)
         Dim line = Entities("AcDb3dPolyline").Single()
         Near({1000 + 60 * Cos30 - 25, 2030 + 50 * Cos30, 5, 1000 + 10 * Cos30 - 5, 2005 + 10 * Cos30, 7}, line("Coordinates"))
-        Assert.Equal({"A", "B", "5", "7"}, Entities("AcDbText").Select(Function(t) t("TextString")).Take(2).
-                     Concat(Entities("AcDbText").Skip(2).Select(Function(t) CStr(Val(t("TextString"))))))
+        Dim texts = Entities("AcDbText").Select(Function(t) t("TextString")).ToList()
+        Assert.Equal({"A", "B"}, texts.Take(2))
+        Assert.Equal({5.0, 7.0}, texts.Skip(2).Select(Function(t) Val(t)))
         Assert.Single(Records("ZOOM"))
     End Sub
 

@@ -336,21 +336,17 @@ Public Class AcadPoint
 End Class
 
 ''' <summary>
-''' A lightweight (2D) polyline: x,y vertices in the OCS of its Normal, at height Elevation.
+''' What both polylines share: their vertices and whether they are closed.
 ''' </summary>
-Public Class AcadLWPolyline
+Public MustInherit Class AcadPolyline
     Inherits AcadEntity
 
     Friend Co As Double() = {}
     Friend IsClosed As Boolean
-    Friend Elev As Double
-    Friend Nrm As Double() = {0, 0, 1}
 
     Friend Sub New(Doc As AcadDocument, Handle As String)
         MyBase.New(Doc, Handle)
     End Sub
-
-    Public Overrides ReadOnly Property ObjectName As String = "AcDbPolyline"
 
     Public ReadOnly Property Coordinates As Object
         Get
@@ -367,6 +363,31 @@ Public Class AcadLWPolyline
             Changed()
         End Set
     End Property
+
+    Protected Overrides Sub WriteFields(F As List(Of String))
+        F.AddRange({"Coordinates=" & Nums(Co), "Closed=" & IsClosed.ToString()})
+    End Sub
+
+    Protected Overrides Sub ReadFields(V As Dictionary(Of String, String))
+        Co = Nms(V, "Coordinates", Co)
+        IsClosed = Bool(V, "Closed", IsClosed)
+    End Sub
+End Class
+
+''' <summary>
+''' A lightweight (2D) polyline: x,y vertices in the OCS of its Normal, at height Elevation.
+''' </summary>
+Public Class AcadLWPolyline
+    Inherits AcadPolyline
+
+    Friend Elev As Double
+    Friend Nrm As Double() = {0, 0, 1}
+
+    Friend Sub New(Doc As AcadDocument, Handle As String)
+        MyBase.New(Doc, Handle)
+    End Sub
+
+    Public Overrides ReadOnly Property ObjectName As String = "AcDbPolyline"
 
     Public ReadOnly Property Elevation As Double
         Get
@@ -394,12 +415,12 @@ Public Class AcadLWPolyline
     End Sub
 
     Protected Overrides Sub WriteFields(F As List(Of String))
-        F.AddRange({"Coordinates=" & Nums(Co), "Closed=" & IsClosed.ToString(), "Elevation=" & Num(Elev), "Normal=" & Nums(Nrm)})
+        MyBase.WriteFields(F)
+        F.AddRange({"Elevation=" & Num(Elev), "Normal=" & Nums(Nrm)})
     End Sub
 
     Protected Overrides Sub ReadFields(V As Dictionary(Of String, String))
-        Co = Nms(V, "Coordinates", Co)
-        IsClosed = Bool(V, "Closed", IsClosed)
+        MyBase.ReadFields(V)
         Elev = Dbl(V, "Elevation", Elev)
         Nrm = ToPoint(Nms(V, "Normal", Nrm))
     End Sub
@@ -409,10 +430,7 @@ End Class
 ''' A 3D polyline: x,y,z vertices in WCS.
 ''' </summary>
 Public Class Acad3DPolyline
-    Inherits AcadEntity
-
-    Friend Co As Double() = {}
-    Friend IsClosed As Boolean
+    Inherits AcadPolyline
 
     Friend Sub New(Doc As AcadDocument, Handle As String)
         MyBase.New(Doc, Handle)
@@ -420,36 +438,11 @@ Public Class Acad3DPolyline
 
     Public Overrides ReadOnly Property ObjectName As String = "AcDb3dPolyline"
 
-    Public ReadOnly Property Coordinates As Object
-        Get
-            Return Co.ToArray()
-        End Get
-    End Property
-
-    Public Property Closed As Boolean
-        Get
-            Return IsClosed
-        End Get
-        Set(value As Boolean)
-            IsClosed = value
-            Changed()
-        End Set
-    End Property
-
     Protected Overrides Sub Transform(M As Double(,))
         For i As Integer = 0 To Co.Length - 3 Step 3
             Dim P As Double() = Geo.Apply(M, {Co(i), Co(i + 1), Co(i + 2)})
             Array.Copy(P, 0, Co, i, 3)
         Next
-    End Sub
-
-    Protected Overrides Sub WriteFields(F As List(Of String))
-        F.AddRange({"Coordinates=" & Nums(Co), "Closed=" & IsClosed.ToString()})
-    End Sub
-
-    Protected Overrides Sub ReadFields(V As Dictionary(Of String, String))
-        Co = Nms(V, "Coordinates", Co)
-        IsClosed = Bool(V, "Closed", IsClosed)
     End Sub
 End Class
 

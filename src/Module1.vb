@@ -14,14 +14,7 @@ Module Module1
     ''' 入替えと回転は鏡映なので、この関数はそれ自身が逆変換になる（作図→取得の両方に使う）。
     ''' </summary>
     Public Function survXY(ByVal ox As Double, ByVal oy As Double, ByVal x As Double, ByVal y As Double, ByVal angle As Double, ByVal xy As String) As Double
-        Dim r As Double = angle * Math.PI / 180
-        Dim dx As Double = x - ox
-        Dim dy As Double = y - oy
-        If xy = "X" Then
-            Return dy * Math.Cos(r) - dx * Math.Sin(r)
-        Else
-            Return dy * Math.Sin(r) + dx * Math.Cos(r)
-        End If
+        Return mathXY(oy, ox, y, x, angle, xy)
     End Function
 
     ''' <summary>
@@ -42,14 +35,7 @@ Module Module1
     ''' mathXYの逆変換。原点(ox, oy)からの差をangle度だけ右回りに回した値。
     ''' </summary>
     Public Function mathXY_Load(ByVal ox As Double, ByVal oy As Double, ByVal x As Double, ByVal y As Double, ByVal angle As Double, ByVal xy As String) As Double
-        Dim r As Double = angle * Math.PI / 180
-        Dim dx As Double = x - ox
-        Dim dy As Double = y - oy
-        If xy = "X" Then
-            Return dx * Math.Cos(r) + dy * Math.Sin(r)
-        Else
-            Return -dx * Math.Sin(r) + dy * Math.Cos(r)
-        End If
+        Return mathXY(ox, oy, x, y, -angle, xy)
     End Function
 
     ''' <summary>

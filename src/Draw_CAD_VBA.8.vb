@@ -307,6 +307,7 @@ Partial Module Draw_CAD_VBA
             xx2 = inputText
             ' Val of the stored suffix is the default shown, so a blank suffix shows 0.
             Dim xx3 As Integer = Val(inputName)
+            InpuNON = 0
             'inputBOX
             xx1 = InputBox("最初に登録する点番を入力してください。" & vbCrLf & "終了する場合は【キャンセル】を選択してください。", "点番初期値の入力", xx1)
             ' InputBox returns "" both on Cancel and on an empty answer, so either one ends the

@@ -284,5 +284,15 @@ Public Class CadJobsTests
         Assert.Equal("0", f.Text_ZR.Text)
         Assert.Equal({"プロットするデータが無いか、番号がありません。"}, Shown)
         Assert.Empty(Records("ENTITY"))
+        ' After one registration, a second one cancelled at its first box takes no pick.
+        File.WriteAllLines(PicksPath, {"5,5,0"})
+        Answer(DialogResult.OK, "1", "T-", "1", DialogResult.OK)
+        f.Button2.PerformClick()
+        Dim rows = f.DataGridView1.Rows.Count
+        File.WriteAllLines(PicksPath, {"6,6,0"})
+        f.Button2.PerformClick()
+        Assert.StartsWith("最初に登録する点番を入力してください。", Shown.Last())
+        Assert.Equal({"6,6,0"}, File.ReadAllLines(PicksPath))
+        Assert.Equal(rows, f.DataGridView1.Rows.Count)
     End Sub
 End Class

@@ -255,16 +255,16 @@ Partial Module Draw_CAD_VBA
                 'オフセット
                 Select Case .ComboBox4.Text
                     Case "上"
-                        x = Val(0) : y = Val(PointLen(1) * scaleX)
+                        x = Val(0) : y = Val(PointLen(1))
 
                     Case "下"
-                        x = Val(0) : y = Val(-PointLen(1) * scaleX)
+                        x = Val(0) : y = Val(-PointLen(1))
 
                     Case "左"
-                        x = Val(-PointLen(1) * scaleX) : y = Val(0)
+                        x = Val(-PointLen(1)) : y = Val(0)
 
                     Case "右"
-                        x = Val(PointLen(1) * scaleX) : y = Val(0)
+                        x = Val(PointLen(1)) : y = Val(0)
 
                 End Select
 

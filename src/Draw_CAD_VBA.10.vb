@@ -147,15 +147,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox4.Text
                     Case "上"
                         Offsetpx = Val(0)
-                        Offsetpy = Val(PTTextSpace * Ptlength)
+                        Offsetpy = Val(PTTextSpace)
                     Case "下"
                         Offsetpx = Val(0)
-                        Offsetpy = Val(-PTTextSpace * Ptlength)
+                        Offsetpy = Val(-PTTextSpace)
                     Case "左"
-                        Offsetpx = Val(-PTTextSpace * Ptlength)
+                        Offsetpx = Val(-PTTextSpace)
                         Offsetpy = Val(0)
                     Case "右"
-                        Offsetpx = Val(PTTextSpace * Ptlength)
+                        Offsetpx = Val(PTTextSpace)
                         Offsetpy = Val(0)
                 End Select
 

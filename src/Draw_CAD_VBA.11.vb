@@ -173,15 +173,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox8.Text
                     Case "上"
                         Shift_X = Val(0)
-                        Shift_Y = Val(wf_BunShiftZ * HRate)
+                        Shift_Y = Val(wf_BunShiftZ)
                     Case "下"
                         Shift_X = Val(0)
-                        Shift_Y = Val(-wf_BunShiftZ * HRate)
+                        Shift_Y = Val(-wf_BunShiftZ)
                     Case "左"
-                        Shift_X = Val(-wf_BunShiftZ * HRate)
+                        Shift_X = Val(-wf_BunShiftZ)
                         Shift_Y = Val(0)
                     Case "右"
-                        Shift_X = Val(wf_BunShiftZ * HRate)
+                        Shift_X = Val(wf_BunShiftZ)
                         Shift_Y = Val(0)
                     ' Any other entry leaves Shift_X and Shift_Y at their default 0.
                     Case Else

@@ -144,15 +144,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox4.Text
                     Case "上"
                         OffsetX = Val(0)
-                        OffsetY = Val(bt13 * Coeff)
+                        OffsetY = Val(bt13)
                     Case "下"
                         OffsetX = Val(0)
-                        OffsetY = Val(-bt13 * Coeff)
+                        OffsetY = Val(-bt13)
                     Case "左"
-                        OffsetX = Val(-bt13 * Coeff)
+                        OffsetX = Val(-bt13)
                         OffsetY = Val(0)
                     Case "右"
-                        OffsetX = Val(bt13 * Coeff)
+                        OffsetX = Val(bt13)
                         OffsetY = Val(0)
                 End Select
 

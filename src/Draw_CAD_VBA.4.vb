@@ -180,15 +180,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox8.Text
                     Case "上"
                         ZX2 = Val(0)
-                        ZY2 = Val(TanKei6 * Kei_N)
+                        ZY2 = Val(TanKei6)
                     Case "下"
                         ZX2 = Val(0)
-                        ZY2 = Val(-TanKei6 * Kei_N)
+                        ZY2 = Val(-TanKei6)
                     Case "左"
-                        ZX2 = Val(-TanKei6 * Kei_N)
+                        ZX2 = Val(-TanKei6)
                         ZY2 = Val(0)
                     Case "右"
-                        ZX2 = Val(TanKei6 * Kei_N)
+                        ZX2 = Val(TanKei6)
                         ZY2 = Val(0)
                 End Select
 

@@ -176,15 +176,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox8.Text
                     Case "上"
                         hxa = Val(0)
-                        hya = Val(txtangle * kW)
+                        hya = Val(txtangle)
                     Case "下"
                         hxa = Val(0)
-                        hya = Val(-txtangle * kW)
+                        hya = Val(-txtangle)
                     Case "左"
-                        hxa = Val(-txtangle * kW)
+                        hxa = Val(-txtangle)
                         hya = Val(0)
                     Case "右"
-                        hxa = Val(txtangle * kW)
+                        hxa = Val(txtangle)
                         hya = Val(0)
                 End Select
 

@@ -40,6 +40,7 @@ Public Class CadJobsTests
     Sub Plot_AllRowsInSurveyAxesThenZoom()
         Dim f = PlotForm()
         f.RadioButton18.Checked = True
+        f.ComboBox4.Text = "右" : f.ComboBox7.Text = "1" : f.ComboBox8.Text = "下" : f.ComboBox11.Text = "1"
         Drawing({})
         Answer()
         f.Button1.PerformClick()
@@ -53,6 +54,10 @@ Public Class CadJobsTests
         Dim texts = Entities("AcDbText").Select(Function(t) t("TextString")).ToList()
         Assert.Equal({"A", "B"}, texts.Take(2))
         Assert.Equal({5.0, 7.0}, texts.Skip(2).Select(Function(t) Val(t)))
+        ' 離れ 1 at 1/500 in a drawing in metres: the name 0.5 right of its point, the Z value 0.5 below.
+        Dim c = Pt(circles(0)("Center"))
+        Near({c(0) + 0.5, c(1)}, Entities("AcDbText")(0)("TextAlignmentPoint"))
+        Near({c(0), c(1) - 0.5}, Entities("AcDbText")(2)("TextAlignmentPoint"))
         Assert.Single(Records("ZOOM"))
     End Sub
 

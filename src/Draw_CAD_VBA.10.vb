@@ -188,7 +188,7 @@ Partial Module Draw_CAD_VBA
                         ' columns 3 to 5 the coordinates.
                         Dim Index As Integer = SearchText(.DataGridView1, PointNoArray(i), 1)
                         Dim Moji As String = .DataGridView1.Item(2, Index).Value
-                        Moji = Moji.Trim()
+                        Moji = Trim(Moji)
                         ' Rows with a blank or whitespace-only name draw nothing.
                         If Moji <> "" Then
                             Dim MoveEN_X As Double

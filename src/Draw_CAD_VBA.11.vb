@@ -432,7 +432,7 @@ Partial Module Draw_CAD_VBA
                     If .DataGridView2.Item(0, i).Value = True Then
 
                         WK_Str = .DataGridView2.Item(4, i).Value
-                        WK_Str = WK_Str.Trim
+                        WK_Str = Trim(WK_Str)
 
                         If WK_Str <> "" Then
 

@@ -203,7 +203,7 @@ Partial Module Draw_CAD_VBA
                     If .DataGridView2.Item(0, i).Value = True Then
                         Mozi1 = CStr(.DataGridView2.Item(4, i).Value)
                         '街区名称座標　引用
-                        Mozi1 = Mozi1.Trim
+                        Mozi1 = Trim(Mozi1)
                         If Mozi1 <> "" Then
                             Dim DrwNo() As String
                             ' Column 4 holds comma-separated point names. Each name is looked up

@@ -195,7 +195,7 @@ Partial Module Draw_CAD_VBA
             For i As Integer = 0 To Form1.DataGridView2.Rows.Count - 1
                 If Form1.DataGridView2.Item(0, i).Value = True Then
                     Dim Riyousuu As String = Form1.DataGridView2.Item(4, i).Value
-                    Riyousuu = Riyousuu.Trim
+                    Riyousuu = Trim(Riyousuu)
                     If Riyousuu = "" Then
                     Else
                         Dim Wstr As String() = Split(Riyousuu, ",")         'World
@@ -374,7 +374,7 @@ Partial Module Draw_CAD_VBA
 
                         If .DataGridView2.Item(0, i).Value = True Then
                             Dim Riyousuu As String = .DataGridView2.Item(4, i).Value
-                            Riyousuu = Riyousuu.Trim
+                            Riyousuu = Trim(Riyousuu)
                             If Riyousuu = "" Then
                             Else
                                 Dim Wstr As String() = Split(Riyousuu, ",")         'World

@@ -77,6 +77,7 @@ Partial Module Draw_CAD_VBA
                 Dim MinY As Double = 0
                 Dim MaxX As Double = 0
                 Dim MaxY As Double = 0
+                Dim MinMaxSet As Boolean = False
 
                 For i = 0 To MaxN
                     If DS(i) <> "" Then
@@ -104,9 +105,10 @@ Partial Module Draw_CAD_VBA
 
                         ' The first point seeds both corners so that the 0 starting values do not
                         ' pull the box toward the origin.
-                        If i = 0 Then
+                        If MinMaxSet = False Then
                             MinX = x : MinY = y
                             MaxX = x : MaxY = y
+                            MinMaxSet = True
                         End If
                         If MinX > x Then MinX = x
                         If MinY > y Then MinY = y
@@ -158,7 +160,7 @@ Partial Module Draw_CAD_VBA
                 If .DataGridView2.Item(0, i).Value = True Then         '点描
                     T1 = .DataGridView2.Item(4, i).Value
                     ' Trim acts on the whole cell text, not on each number inside it.
-                    T1 = T1.Trim
+                    T1 = Trim(T1)
                     If DrwPNo = "" Then
                         DrwPNo = T1
                     Else

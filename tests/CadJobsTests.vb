@@ -132,6 +132,8 @@ Public Class CadJobsTests
         Dim f = OpenForm()
         Points(f, "1,A,0,0,0", "2,B,10,0,0", "3,C,10,15,0", "4,D,0,15,0", "5,E,20,0,0")
         Blocks(f, "R|1,2,3,4", "T|2,5,3")
+        ' A checked block whose point numbers were never typed is passed over.
+        f.DataGridView2.Rows.Add(True, Nothing, "U")
         f.ComboBox20.Text = "2"
         f.Button4.PerformClick()
         Assert.Equal(150.0, CDbl(f.DataGridView2.Item(3, 0).Value))
@@ -144,6 +146,8 @@ Public Class CadJobsTests
         f.RadioButton4.Checked = True : f.RadioButton6.Checked = True
         Points(f, "1,A,0,0,0", "2,B,10,0,0", "3,C,10,15,0", "4,D,0,15,0")
         Blocks(f, "R|1,2,3,4")
+        ' A point whose name was never typed gets no name.
+        f.DataGridView1.Item(2, 3).Value = Nothing
         f.CheckBox11.Checked = True
         f.CheckBox12.Checked = True
         f.CheckBox13.Checked = True
@@ -157,6 +161,7 @@ Public Class CadJobsTests
         Near({0, 0, 0, 10, 15, 10, 15, 0}, ring("Coordinates"))
         Dim texts = Entities("AcDbText").Select(Function(t) t("TextString")).ToList()
         Assert.Contains("R", texts)
+        Assert.Equal({"A", "B", "C"}, texts.Where(Function(t) t Like "[A-D]"))
         Assert.Equal(2, texts.Where(Function(t) Val(t) = 10).Count())
         Assert.Equal(2, texts.Where(Function(t) Val(t) = 15).Count())
         Assert.Equal("R", Records("GROUP").Single()(1))

@@ -368,6 +368,7 @@ Partial Module Draw_CAD_VBA
                 Dim st2 As Double = 0
                 Dim st3 As Double = 0
                 Dim st4 As Double = 0
+                Dim stSet As Boolean = False
 
                 For i As Integer = 0 To 文字数
 
@@ -385,11 +386,12 @@ Partial Module Draw_CAD_VBA
                             ZoomY = mmXY(Uke_D, Uke_D2, mathXY(土WX, 土WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "Y")) + ZtxtY1
                         End If
 
-                        If i = 0 Then
+                        If stSet = False Then
                             st1 = ZoomX
                             st2 = ZoomY
                             st3 = ZoomX
                             st4 = ZoomY
+                            stSet = True
                         End If
 
                         If st1 > ZoomX Then

@@ -495,6 +495,7 @@ Partial Module Draw_CAD_VBA
                                                 If wk_flag = True Then
                                                     MessageBox.Show("結線作図中に予期せぬエラーが発生しました。" & vbCrLf & "または、作図待ち中に次の動作が行われた可能性があります。作図待ち時間を変更して再度実行して下さい。", "結線作図エラー", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                                                     ErrNo = ErrNo + 1
+                                                    obj_groupas.Delete()
                                                     Return False
                                                     Exit Function
                                                 End If

@@ -341,6 +341,7 @@ Partial Module Draw_CAD_VBA
                         If LWFlg = True Then
                             Windows.Forms.MessageBox.Show("結線作図中に予期せぬエラーが発生しました。" & vbCrLf & "または、作図待ち中に次の動作が行われた可能性があります。作図待ち時間を変更して再度実行して下さい。", "結線作図エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             ErrNo = ErrNo + 1
+                            SBL10.Delete()
                             Return False
                         End If
                     Else

@@ -20,6 +20,7 @@ Module Draw_CAD_VBA
         ' k scales the pixel sizes below so they look the same at any screen DPI, with 120 DPI as
         ' the reference. At 96 DPI k is 0.8; at 144 DPI k is 1.2, so a width of 230 becomes 276.
         Dim k As Double = g.DpiX / 120
+        g.Dispose()
         With Form1.DataGridView4
             .AllowUserToResizeRows = False
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
@@ -148,6 +149,7 @@ Module Draw_CAD_VBA
     Public Sub Moji_set()
         Dim g As Graphics = Form1.Panel2.CreateGraphics()
         Dim k As Double = g.DpiX / 120
+        g.Dispose()
         With Form1.DataGridView5
             .AllowUserToResizeRows = False
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
@@ -223,6 +225,7 @@ Module Draw_CAD_VBA
         Try
             Dim g As Graphics = Form1.Panel2.CreateGraphics()
             Dim k As Double = g.DpiX / 120
+            g.Dispose()
 
             With Form1.DataGridView4
                 Dim DGVCmbCol As New DataGridViewComboBoxColumn

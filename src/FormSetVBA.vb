@@ -210,6 +210,7 @@ Module FormSetVBA
                 ' Finally.
                 pt = Adoc.Utility.GetPoint(, "原点を指示:")
             Catch ex As System.Exception
+                Form1.TopMost = True
                 Exit Sub
             End Try
             With Form1
@@ -248,7 +249,10 @@ Module FormSetVBA
             ang = Get_Ang_VBA()
             ' NaN from Get_Ang_VBA means no angle was taken. The sub leaves before Text_ZR is
             ' changed, and Finally still runs.
-            If Double.IsNaN(ang) Then Exit Sub
+            If Double.IsNaN(ang) Then
+                Form1.TopMost = True
+                Exit Sub
+            End If
             ' Radians are converted to degrees, so π/4 becomes 45.
             ang = ang * 180 / Math.PI
 
@@ -407,7 +411,10 @@ Module FormSetVBA
         Beep()
         ' The confirmation comes first. Get_xyzSet runs before the CAD window is activated.
         If MsgBox("現在のアクティブな【行】から座標点を登録します。" & vbCrLf & vbCrLf & "よろしいですか？", vbQuestion + vbOKCancel, "座標点登録行の確認") _
-            <> MsgBoxResult.Ok Then Exit Sub
+            <> MsgBoxResult.Ok Then
+            Form1.TopMost = True
+            Exit Sub
+        End If
         Call Get_xyzSet()
         Call ACAD_Activate()
         Try
@@ -1068,7 +1075,9 @@ Module FormSetVBA
             Dim memo3 As Integer = 0
             ' DpiX / 120 scales the column widths set below. At 96 DPI the factor is 0.8, so 230
             ' becomes 184. At 120 DPI the widths are used as written.
-            Dim strVer As Double = Form1.Panel2.CreateGraphics().DpiX / 120
+            Dim g As Graphics = Form1.Panel2.CreateGraphics()
+            Dim strVer As Double = g.DpiX / 120
+            g.Dispose()
             Try
                 With Form1
                     While myStreamReader.Peek <> -1 '-ファイル内にデータがある間

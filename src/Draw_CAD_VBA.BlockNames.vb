@@ -43,9 +43,9 @@ Partial Module Draw_CAD_VBA
                     ' Each cell that is neither its "current" entry nor empty adds a distinct
                     ' weight: layer 1, colour 3, line type 5. So every combination gives a
                     ' different sum; for example, layer plus colour gives 4 and all three give 9.
-                    Dim Dindexvalue As Integer = LayerData + ColorData + SenData '-------追加
+                    Dim Dindexvalue As Integer = LayerData + ColorData + SenData
 
-                    If Dindexvalue = 1 Or Dindexvalue = 6 Or Dindexvalue = 4 Or Dindexvalue = 9 Then '-------追加
+                    If Dindexvalue = 1 Or Dindexvalue = 6 Or Dindexvalue = 4 Or Dindexvalue = 9 Then
                         w_color = CStr(.DataGridView4.Item(0, 6).Value)
                     End If
 

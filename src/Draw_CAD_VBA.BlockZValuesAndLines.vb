@@ -7,13 +7,13 @@ Partial Module Draw_CAD_VBA
     ''' <summary>
     ''' Both drawing functions increment this on failure; nothing here resets it.
     ''' </summary>
-    Public ErrNo As Integer '①
+    Public ErrNo As Integer
 
     ''' <summary>
     ''' This is read right after GetTxtH; a nonzero height stops label drawing.
     ''' </summary>
-    Private ChkTxtH As Double '①
-    Private DrwPNo As String '①
+    Private ChkTxtH As Double
+    Private DrwPNo As String
 
     ''' <summary>
     ''' Labels each listed point with its elevation. Returns True when done, or False when the text
@@ -191,7 +191,7 @@ Partial Module Draw_CAD_VBA
                 Dim PtNo_List As IEnumerable(Of String) = DrwPNo.Split(",").Distinct
                 Dim Array_C As Integer = PtNo_List.ToArray.Length
 
-                Dim wf_SCoordXY(2) As Double 'White Print Data
+                Dim wf_SCoordXY(2) As Double
 
                 Dim Ktn_Kensu As Integer
 
@@ -229,12 +229,11 @@ Partial Module Draw_CAD_VBA
 
                         ' Column 5 is both the label text and the Z value. A blank elevation draws
                         ' nothing for that point.
-                        Dim str_DAN As String = .DataGridView1.Item(5, Kai_SUm).Value '①
+                        Dim str_DAN As String = .DataGridView1.Item(5, Kai_SUm).Value
                         str_DAN = Trim(str_DAN)
 
                         If str_DAN <> "" Then
 
-                            'White Print Data Array
                             If .RadioButton9.Checked = True Then
 
                                 wf_SCoordXY(0) = mmXY(H_tani1, H_tani2, survXY(JTen, STen, Val(.DataGridView1.Item(3, Kai_SUm).Value), Val(.DataGridView1.Item(4, Kai_SUm).Value), roll_, "X")) + Shift_X + xZure
@@ -286,7 +285,7 @@ Partial Module Draw_CAD_VBA
 
             MessageBox.Show("Z座標値作図中にエラーが発生しました。", "Z座標値作図エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
-            ErrNo = ErrNo + 1 '④
+            ErrNo = ErrNo + 1
             Return False
         End Try
     End Function
@@ -304,11 +303,7 @@ Partial Module Draw_CAD_VBA
         Dim obj_groupas As Object = Nothing
 
 
-#If jallerioS Then
-#Else
 
-        ' This body is compiled only when jallerioS is not defined. Otherwise the function returns
-        ' Nothing.
         Try
 
 
@@ -407,8 +402,8 @@ Partial Module Draw_CAD_VBA
 
                 Dim Rec_NO As Integer = 0
                 Dim wf_ArrayGrpPl() As Double
-                Dim WK_Ary_jallerioSPL As Object = Nothing
-                Dim WK_Ary_jallerioGRP As Object = Nothing
+                Dim WK_LwPline As Object = Nothing
+                Dim WK_Pline3D As Object = Nothing
                 Dim DataPtVBA(0) As Object
 
                 '計算用変数は広い範囲で使うのでDimはまとめてあらかじめ行っておく。
@@ -480,9 +475,9 @@ Partial Module Draw_CAD_VBA
                                             ' bound 5.
                                             ReDim Preserve wf_ArrayGrpPl(PL_CNT - 1)
 
-                                            WK_Ary_jallerioSPL = LwPlinePlot(wf_ArrayGrpPl, TxtLayer, TxtCol, "ByLayer", TxtLtype, 1, True, 1)
+                                            WK_LwPline = LwPlinePlot(wf_ArrayGrpPl, TxtLayer, TxtCol, "ByLayer", TxtLtype, 1, True, 1)
 
-                                            DataPtVBA(0) = WK_Ary_jallerioSPL
+                                            DataPtVBA(0) = WK_LwPline
                                         Else
 
                                             ' In 3D each point takes 3 slots, so 3 points give
@@ -491,7 +486,7 @@ Partial Module Draw_CAD_VBA
 
                                             If ProcName = "gcad" AndAlso FileMajorVer < 25 Then
                                                 Dim wk_flag As Boolean = False
-                                                WK_Ary_jallerioGRP = Gcad21_Pline3DPlot(obj_groupas, wf_ArrayGrpPl, TxtLayer, TxtCol, "ByLayer", TxtLtype, 1, True, wk_flag, 1)
+                                                WK_Pline3D = Gcad21_Pline3DPlot(obj_groupas, wf_ArrayGrpPl, TxtLayer, TxtCol, "ByLayer", TxtLtype, 1, True, wk_flag, 1)
                                                 If wk_flag = True Then
                                                     MessageBox.Show("結線作図中に予期せぬエラーが発生しました。" & vbCrLf & "または、作図待ち中に次の動作が行われた可能性があります。作図待ち時間を変更して再度実行して下さい。", "結線作図エラー", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                                                     ErrNo = ErrNo + 1
@@ -500,10 +495,10 @@ Partial Module Draw_CAD_VBA
                                                     Exit Function
                                                 End If
                                             Else
-                                                WK_Ary_jallerioGRP = Pline3DPlot(wf_ArrayGrpPl, TxtLayer, TxtCol, "ByLayer", TxtLtype, 1, True, 1)
+                                                WK_Pline3D = Pline3DPlot(wf_ArrayGrpPl, TxtLayer, TxtCol, "ByLayer", TxtLtype, 1, True, 1)
                                             End If
 
-                                            DataPtVBA(0) = WK_Ary_jallerioGRP
+                                            DataPtVBA(0) = WK_Pline3D
 
                                         End If
 
@@ -565,12 +560,11 @@ Partial Module Draw_CAD_VBA
                 End If
             End If
 
-            ErrNo = ErrNo + 1 '④
+            ErrNo = ErrNo + 1
             Return False
 
         End Try
 
-#End If
 
     End Function
 

@@ -21,7 +21,7 @@ Partial Module Draw_CAD_VBA
         Try
             With Form1
 
-                '>=0130 点データからレイヤー、色、線種の設定変更
+                '点データからレイヤー、色、線種の設定変更
                 If .CheckBox6.Checked Then
                     Dim LyrInt, ColorInt, LinetInt As Integer
                     LyrInt = 0 : If .DataGridView4(0, 0).Value = "現在画層" Or .DataGridView4(0, 0).Value = "" Then LyrInt = 0 Else LyrInt = 1

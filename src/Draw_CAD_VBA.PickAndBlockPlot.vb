@@ -305,7 +305,7 @@ Partial Module Draw_CAD_VBA
                     Dim Point_Y As Double
                     Dim Point_Z As Double
 
-                    If .RadioButton9.Checked Then 'sugar.plain
+                    If .RadioButton9.Checked Then
 
                         ' "無" means no rounding. Otherwise the number chosen there is passed to
                         ' RoundVB as the digit count.

@@ -201,9 +201,9 @@ Partial Module Draw_CAD_VBA
                             zz = mmXY(Unit_Type, Unit_Xy_Type, Val(.DataGridView1.Item(5, i).Value) - Wz) + Rz
                         End If
 
-                        p_(0) = zx  'Adviews' POINT_3D
-                        p_(1) = zy  'Adviews' POINT_3D
-                        p_(2) = zz  'Adviews' POINT_3D
+                        p_(0) = zx
+                        p_(1) = zy
+                        p_(2) = zz
                         CharM_11 = Trim(CharM_11)
                         If CharM_11 <> "" Then
                             ' The plane option flattens every label to Z = 0.

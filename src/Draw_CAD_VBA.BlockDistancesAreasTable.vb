@@ -344,10 +344,10 @@ Partial Module Draw_CAD_VBA
                     Dim shukei2 As String
                     Dim NP1 As Integer
                     Dim NP2 As Integer
-                    Dim X1 As Double
                     Dim Y1 As Double
-                    Dim X2 As Double
+                    Dim Z1 As Double
                     Dim Y2 As Double
+                    Dim Z2 As Double
                     Dim kettei As Double
                     Dim Summ As Double = 0
                     Dim AiCnT As Integer = 0
@@ -392,17 +392,15 @@ Partial Module Draw_CAD_VBA
 
                                         NP1 = CInt(Val(SearchText(.DataGridView1, shukei1, 1)))
                                         NP2 = CInt(Val(SearchText(.DataGridView1, shukei2, 1)))
-                                        ' These reads are one column left of the ones in GaiDist.
-                                        ' Area gets columns 3 and 4, which GaiDist reads as X and
-                                        ' Y.
-                                        Dim Z1 As Double = Val(.DataGridView1.Item(3, NP1).Value)
-                                        X1 = Val(.DataGridView1.Item(4, NP1).Value)
-                                        Y1 = Val(.DataGridView1.Item(5, NP1).Value)
-                                        Dim Z2 As Double = Val(.DataGridView1.Item(3, NP2).Value)
-                                        X2 = Val(.DataGridView1.Item(4, NP2).Value)
-                                        Y2 = Val(.DataGridView1.Item(5, NP2).Value)
+                                        ' Area gets columns 3 and 4, X and Y, as GaiDist reads them.
+                                        Dim X1 As Double = Val(.DataGridView1.Item(3, NP1).Value)
+                                        Y1 = Val(.DataGridView1.Item(4, NP1).Value)
+                                        Z1 = Val(.DataGridView1.Item(5, NP1).Value)
+                                        Dim X2 As Double = Val(.DataGridView1.Item(3, NP2).Value)
+                                        Y2 = Val(.DataGridView1.Item(4, NP2).Value)
+                                        Z2 = Val(.DataGridView1.Item(5, NP2).Value)
 
-                                        Dim Space As Double = Area(Z1, X1, Z2, X2)
+                                        Dim Space As Double = Area(X1, Y1, X2, Y2)
                                         Summ += Space
 
                                         If BB = UBound(Wstr) Then
@@ -537,12 +535,12 @@ Partial Module Draw_CAD_VBA
                     Return False
                 End If
 
-                Dim str_json As String = ""
+                Dim str_Format As String = ""
                 If .ComboBox14.Text <> "無" Then
                     If .CheckBox10.Checked = True Then
-                        str_json = "N" & .ComboBox14.Text
+                        str_Format = "N" & .ComboBox14.Text
                     Else
-                        str_json = "F" & .ComboBox14.Text
+                        str_Format = "F" & .ComboBox14.Text
                     End If
                 End If
 
@@ -563,7 +561,7 @@ Partial Module Draw_CAD_VBA
                             If Not IsDBNull(d_v) AndAlso Not String.IsNullOrWhiteSpace(d_v) Then
                                 If noc(z) >= 3 And .ComboBox14.Text <> "無" Then  '座標,標高値
                                     Dim tmp_d As Double = RoundVB(Val(d_v), Val(.ComboBox14.Text))
-                                    HT(i, z) = tmp_d.ToString(str_json)
+                                    HT(i, z) = tmp_d.ToString(str_Format)
                                 Else
                                     HT(i, z) = CStr(d_v).Trim()
                                 End If
@@ -581,9 +579,9 @@ Partial Module Draw_CAD_VBA
 
                 '座標値表作図
                 Dim WcsM(,) As Double = MyGetWcsMatrix()
-                Dim uscM(,) As Double = MyGetUcsMatrix()
+                Dim UcsM(,) As Double = MyGetUcsMatrix()
                 Dim sPoint() As Double = {0, 0, 0}
-                Dim UcsMcheck As Boolean = .Check_Txt_Ucs.Checked AndAlso EqMatrix_4to4(WcsM, uscM) = False
+                Dim UcsMcheck As Boolean = .Check_Txt_Ucs.Checked AndAlso EqMatrix_4to4(WcsM, UcsM) = False
 
                 Dim Acad_Table As Object
                 If UcsMcheck = False Then
@@ -598,7 +596,7 @@ Partial Module Draw_CAD_VBA
                         Acad_Table = AcadTable(point, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
                     Else
                         Acad_Table = AcadTable(sPoint, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
-                        TableObj_Change_UcsDirection(Acad_Table, point, 0, 0, WcsM, uscM)
+                        TableObj_Change_UcsDirection(Acad_Table, point, 0, 0, WcsM, UcsM)
                     End If
                 End If
 

@@ -85,19 +85,19 @@ Partial Module Draw_CAD_VBA
                     Return False
                 End If
 
-                Dim PtunitJPstr As String
+                Dim PtunitIn As String
                 If .RadioButton3.Checked Then
-                    PtunitJPstr = "mm"
+                    PtunitIn = "mm"
                 Else
-                    PtunitJPstr = "m"
+                    PtunitIn = "m"
                 End If
-                Dim PtunitENGstr As String
+                Dim PtunitOut As String
                 Dim Ptlength As Double
                 If .RadioButton5.Checked Then
-                    PtunitENGstr = "mm"
+                    PtunitOut = "mm"
                     Ptlength = 1
                 Else
-                    PtunitENGstr = "m"
+                    PtunitOut = "m"
                     ' Ptlength is 1 for millimetres and 0.001 for metres.
                     Ptlength = 0.001
                 End If
@@ -197,19 +197,19 @@ Partial Module Draw_CAD_VBA
                             ' RadioButton9 chooses survey-axis conversion, otherwise math-axis;
                             ' both rotate by CenterR about CenterE/CenterN.
                             If .RadioButton9.Checked Then
-                                MoveEN_X = mmXY(PtunitJPstr, PtunitENGstr, survXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_X = mmXY(PtunitIn, PtunitOut, survXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
                                                                             CenterR, "X")) + Offsetpx + ObjctPx
-                                MoveEN_Y = mmXY(PtunitJPstr, PtunitENGstr, survXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_Y = mmXY(PtunitIn, PtunitOut, survXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
                                                                             CenterR, "Y")) + Offsetpy + ObjctPy
                                 ' Height is taken relative to CenterZ before the unit change and
                                 ' the object Z shift.
-                                MoveEN_Z = mmXY(PtunitJPstr, PtunitENGstr, Val((.DataGridView1.Item(5, Index).Value)) - CenterZ) + ObjctPz
+                                MoveEN_Z = mmXY(PtunitIn, PtunitOut, Val((.DataGridView1.Item(5, Index).Value)) - CenterZ) + ObjctPz
                             Else
-                                MoveEN_X = mmXY(PtunitJPstr, PtunitENGstr, mathXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_X = mmXY(PtunitIn, PtunitOut, mathXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
                                                                             CenterR, "X")) + Offsetpx + ObjctPx
-                                MoveEN_Y = mmXY(PtunitJPstr, PtunitENGstr, mathXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_Y = mmXY(PtunitIn, PtunitOut, mathXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
                                                                             CenterR, "Y")) + Offsetpy + ObjctPy
-                                MoveEN_Z = mmXY(PtunitJPstr, PtunitENGstr, Val((.DataGridView1.Item(5, Index).Value)) - CenterZ) + ObjctPz
+                                MoveEN_Z = mmXY(PtunitIn, PtunitOut, Val((.DataGridView1.Item(5, Index).Value)) - CenterZ) + ObjctPz
                             End If
                             Txt_Point(0) = MoveEN_X
                             Txt_Point(1) = MoveEN_Y

@@ -219,7 +219,7 @@ Partial Module Draw_CAD_VBA
     ''' <remarks>座標ファイルの選択にチェックの入っている街区のコントロールポイントを表示する</remarks>
     Public Function Gaipoint_Drw() As Object
 
-        Dim MySclL As String = ""
+        Dim MyLayerL As String = ""
         Dim MyColorL As Integer = 0
         Dim MyLtypL As String = ""
 
@@ -232,7 +232,7 @@ Partial Module Draw_CAD_VBA
 
             With Form1
                 ' CheckBox6 turns on the layer, color and linetype taken from row 1 of
-                ' DataGridView4. Otherwise MySclL, MyColorL and MyLtypL stay "", 0 and "".
+                ' DataGridView4. Otherwise MyLayerL, MyColorL and MyLtypL stay "", 0 and "".
                 If .CheckBox6.Checked = True Then
                     Dim T1 As Integer : Dim T2 As Integer : Dim T3 As Integer
                     If .DataGridView4.Item(0, 1).Value = "現在画層" Or .DataGridView4.Item(0, 1).Value = "" Then
@@ -253,7 +253,7 @@ Partial Module Draw_CAD_VBA
                     ' The weights 1, 3 and 5 give a different sum for each set of filled cells.
                     ' For example, color plus linetype gives 3 + 5 = 8, and all three give 9.
                     Select Case T1 + T2 + T3
-                        Case 1, 6, 4, 9 : MySclL = .DataGridView4.Item(0, 1).Value
+                        Case 1, 6, 4, 9 : MyLayerL = .DataGridView4.Item(0, 1).Value
                     End Select
                     Select Case T1 + T2 + T3
                         Case 3, 4, 8, 9 : MyColorL = SetColorIndex(.DataGridView4.Item(1, 1).Value.ToString)
@@ -359,10 +359,10 @@ Partial Module Draw_CAD_VBA
                         ' The radius is HH / 2, so the circle's diameter is HH. For example, HH =
                         ' 1.25 gives a radius of 0.625.
                         If .ComboBox2.Text = "円" Then          '座標に円を描く(半径はスケールと係数を乗じた値/2)
-                            AcadCircle(Base, HH / 2, MySclL, MyColorL, "ByLayer", MyLtypL, 1, 0)
+                            AcadCircle(Base, HH / 2, MyLayerL, MyColorL, "ByLayer", MyLtypL, 1, 0)
 
                         ElseIf .ComboBox2.Text = "点" Then          '座標に点を描く
-                            AcadDBPoint(Base, MySclL, MyColorL, 0)
+                            AcadDBPoint(Base, MyLayerL, MyColorL, 0)
 
                         End If
                     End If

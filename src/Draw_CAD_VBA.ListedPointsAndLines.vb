@@ -14,7 +14,7 @@ Partial Module Draw_CAD_VBA
     ''' </summary>
     Private Function Aria_point() As Object
 
-        Dim PlayerName As String = ""
+        Dim LayerName As String = ""
         Dim ColorIndex As Integer = 0
         Dim LineType As String = ""
         Dim PDSIZE As Object = Nothing
@@ -67,7 +67,7 @@ Partial Module Draw_CAD_VBA
                     ' Layer is taken for every sum that includes weight 1 (1, 4, 6, 9). The colour
                     ' and line-type tests below do the same for weights 3 and 5.
                     If opflg = 1 Or opflg = 6 Or opflg = 4 Or opflg = 9 Then
-                        PlayerName = CStr(.DataGridView4.Item(0, 1).Value)
+                        LayerName = CStr(.DataGridView4.Item(0, 1).Value)
                     End If
                     If opflg = 3 OrElse opflg = 4 OrElse opflg = 8 OrElse opflg = 9 Then
                         ColorIndex = SetColorIndex(.DataGridView4.Item(1, 1).Value.ToString)
@@ -149,15 +149,15 @@ Partial Module Draw_CAD_VBA
                 End If
 
                 Dim strRange As String
-                Dim strYen As String
+                Dim strKamma As String
                 'カンマの数を求める
                 strRange = .TextBox1.Text
-                strYen = ","
+                strKamma = ","
                 Dim iKammaSuu As Integer
                 ' Counts commas by length difference. For example, "3,7,12" is 6 long and 4
                 ' without commas, so there are 2 commas and the loop reads three entries (indices
                 ' 0 to 2).
-                iKammaSuu = (strRange.Length - (strRange.Replace(strYen, "")).Length) \ strYen.Length
+                iKammaSuu = (strRange.Length - (strRange.Replace(strKamma, "")).Length) \ strKamma.Length
 
 
                 '区切り文字で文字列を分割する
@@ -212,10 +212,10 @@ Partial Module Draw_CAD_VBA
                             If .ComboBox2.Text = "円" Then
                                 ' Radius is half the marking size, so the circle's diameter equals
                                 ' the value used for PDSIZE.
-                                AcadCircle(vt, (mk_size / 2), PlayerName, ColorIndex, "ByLayer", LineType, 1, 0)
+                                AcadCircle(vt, (mk_size / 2), LayerName, ColorIndex, "ByLayer", LineType, 1, 0)
 
                             ElseIf .ComboBox2.Text = "点" Then
-                                AcadDBPoint(vt, PlayerName, ColorIndex, 0)
+                                AcadDBPoint(vt, LayerName, ColorIndex, 0)
                             End If
 
                         End If
@@ -262,7 +262,7 @@ Partial Module Draw_CAD_VBA
     ''' </summary>
     Private Function Aria_Line() As Object
 
-        Dim PlayerName As String = ""
+        Dim LayerName As String = ""
         Dim ColorIndex As Integer = 0
         Dim LineType As String = ""
         Dim TmpObj As Object = Nothing
@@ -327,7 +327,7 @@ Partial Module Draw_CAD_VBA
                     opflg = layerbin + colorbin + linebin
 
                     If opflg = 1 Or opflg = 6 Or opflg = 4 Or opflg = 9 Then
-                        PlayerName = CStr(.DataGridView4.Item(0, 3).Value)
+                        LayerName = CStr(.DataGridView4.Item(0, 3).Value)
                     End If
 
                     If opflg = 3 OrElse opflg = 4 OrElse opflg = 8 OrElse opflg = 9 Then
@@ -372,13 +372,13 @@ Partial Module Draw_CAD_VBA
                     Unit_o = "m"
                 End If
                 Dim strRange As String
-                Dim strYen As String
+                Dim strKamma As String
                 'カンマの数を求める
 
                 strRange = .TextBox1.Text
-                strYen = ","
+                strKamma = ","
                 Dim iKammaSuu As Integer
-                iKammaSuu = (strRange.Length - (strRange.Replace(strYen, "")).Length) \ strYen.Length
+                iKammaSuu = (strRange.Length - (strRange.Replace(strKamma, "")).Length) \ strKamma.Length
 
                 '区切り文字で文字列を分割する
                 Dim ary() As String = Split(.TextBox1.Text, ",")
@@ -469,7 +469,7 @@ Partial Module Draw_CAD_VBA
                     ' Keeps only the filled values. For example, four connected points in 2D give
                     ' i5 = 8 and vt(0 To 7).
                     ReDim Preserve vt(i5 - 1)
-                    Acad_Vba_Tool.LwPlinePlot(vt, PlayerName, ColorIndex, "ByLayer", LineType, 1, False, 0)
+                    Acad_Vba_Tool.LwPlinePlot(vt, LayerName, ColorIndex, "ByLayer", LineType, 1, False, 0)
 
                 Else      '3次元用
 
@@ -481,7 +481,7 @@ Partial Module Draw_CAD_VBA
                         Dim ErrFlg As Boolean = False
                         ' The gcad path uses the temporary selection set TmpObj and reports
                         ' failure through ErrFlg rather than an exception.
-                        Acad_Vba_Tool.Gcad21_Pline3DPlot(TmpObj, vt, PlayerName, ColorIndex, "ByLayer", LineType, 1, False, ErrFlg, 0)
+                        Acad_Vba_Tool.Gcad21_Pline3DPlot(TmpObj, vt, LayerName, ColorIndex, "ByLayer", LineType, 1, False, ErrFlg, 0)
 
                         If ErrFlg Then
 
@@ -493,7 +493,7 @@ Partial Module Draw_CAD_VBA
                         End If
 
                     Else
-                        Acad_Vba_Tool.Pline3DPlot(vt, PlayerName, ColorIndex, "ByLayer", LineType, 1, False, 0)
+                        Acad_Vba_Tool.Pline3DPlot(vt, LayerName, ColorIndex, "ByLayer", LineType, 1, False, 0)
                     End If
 
                 End If

@@ -34,28 +34,28 @@ Partial Module Draw_CAD_VBA
                 Dim zahyou_data(,) As Object
                 If .CheckBox6.Checked = True Then
                     Dim Process_NO As Integer = 0
-                    Dim Dim1, Dim2, Dim3 As Integer
+                    Dim Layer_flag, Color_flag, Ltype_flag As Integer
                     ' "現在画層" or a blank cell keeps the current layer. The colour and linetype
                     ' cells follow the same rule.
                     If .DataGridView4.Item(0, 4).Value = "現在画層" Or .DataGridView4.Item(0, 4).Value = "" Then
-                        Dim1 = 0
+                        Layer_flag = 0
                     Else
-                        Dim1 = 1
+                        Layer_flag = 1
                     End If
                     If .DataGridView4.Item(1, 4).Value = "現在色" Or .DataGridView4.Item(1, 4).Value = "" Then
-                        Dim2 = 0
+                        Color_flag = 0
                     Else
-                        Dim2 = 3
+                        Color_flag = 3
                     End If
                     If .DataGridView4.Item(2, 4).Value = "現在線種" Or .DataGridView4.Item(2, 4).Value = "" Then
-                        Dim3 = 0
+                        Ltype_flag = 0
                     Else
-                        Dim3 = 5
+                        Ltype_flag = 5
                     End If
                     ' Weights 1, 3 and 5 give each mix of overrides its own sum, e.g. colour plus
                     ' linetype is 8 and all three are 9. This lets the checks below test the set
                     ' by value.
-                    Process_NO = Dim1 + Dim2 + Dim3
+                    Process_NO = Layer_flag + Color_flag + Ltype_flag
                     If Process_NO = 1 Or Process_NO = 6 Or Process_NO = 4 Or Process_NO = 9 Then
                         mylayer = .DataGridView4.Item(0, 4).Value
                     End If
@@ -82,10 +82,10 @@ Partial Module Draw_CAD_VBA
                     bairitu = 0.001
                 End If
                 Dim BAI_Scale As Double = Val(.ComboBox1.Text)
-                Dim T_Width, Ymoji_KUKAN, ZATSU3 As Double
+                Dim T_Width, rowH, Wid_No As Double
                 ' The width is made negative here. Row heights use its absolute value.
                 T_Width = Val(.ComboBox12.Text) * BAI_Scale * -1 * bairitu
-                Ymoji_KUKAN = Val(.ComboBox13.Text) * BAI_Scale * bairitu
+                rowH = Val(.ComboBox13.Text) * BAI_Scale * bairitu
                 Dim TMPWID(4) As Double
                 Dim Setumei(4) As String
                 Dim DataNO As Integer = 0
@@ -100,73 +100,73 @@ Partial Module Draw_CAD_VBA
                 ' zahyou_data columns in the same order, so ZAHYOU_H_NO keeps each column lined up
                 ' with its header and width.
                 If .CheckBox1.Checked = True Then
-                    ZATSU3 = Val(.TextBox2.Text) * BAI_Scale
-                    TMPWID(DataNO) = ZATSU3 * bairitu
+                    Wid_No = Val(.TextBox2.Text) * BAI_Scale
+                    TMPWID(DataNO) = Wid_No * bairitu
                     Setumei(DataNO) = "番号"
                     DataNO += 1
                     IndexNO_P_NO = 1
                 Else
-                    ZATSU3 = 0
+                    Wid_No = 0
                 End If
-                Dim Zatsu_X As Double
+                Dim Wid_Name As Double
                 If .CheckBox2.Checked = True Then
-                    Zatsu_X = Val(.TextBox3.Text) * BAI_Scale
-                    TMPWID(DataNO) = Zatsu_X * bairitu
+                    Wid_Name = Val(.TextBox3.Text) * BAI_Scale
+                    TMPWID(DataNO) = Wid_Name * bairitu
                     Setumei(DataNO) = "点名"
                     DataNO += 1
                     IndexNO_Tenmei = 2
                 Else
-                    Zatsu_X = 0
+                    Wid_Name = 0
                 End If
-                Dim Zatsu_Y As Double
+                Dim Wid_X As Double
                 If .CheckBox3.Checked = True Then
-                    Zatsu_Y = Val(.TextBox4.Text) * BAI_Scale
-                    TMPWID(DataNO) = Zatsu_Y * bairitu
+                    Wid_X = Val(.TextBox4.Text) * BAI_Scale
+                    TMPWID(DataNO) = Wid_X * bairitu
                     Setumei(DataNO) = "X座標"
                     DataNO += 1
                     IndexNO_PX = 3
                 Else
-                    Zatsu_Y = 0
+                    Wid_X = 0
                 End If
-                Dim Zatsu_Z As Double
+                Dim Wid_Y As Double
                 If .CheckBox4.Checked = True Then
-                    Zatsu_Z = Val(.TextBox5.Text) * BAI_Scale
-                    TMPWID(DataNO) = Zatsu_Z * bairitu
+                    Wid_Y = Val(.TextBox5.Text) * BAI_Scale
+                    TMPWID(DataNO) = Wid_Y * bairitu
                     Setumei(DataNO) = "Y座標"
                     DataNO += 1
                     IndexNO_PY = 4
                 Else
-                    Zatsu_Z = 0
+                    Wid_Y = 0
                 End If
-                Dim zatsu_H As Double
+                Dim Wid_Z As Double
                 If .CheckBox5.Checked = True Then
-                    zatsu_H = Val(.TextBox6.Text) * BAI_Scale
-                    TMPWID(DataNO) = zatsu_H * bairitu
+                    Wid_Z = Val(.TextBox6.Text) * BAI_Scale
+                    TMPWID(DataNO) = Wid_Z * bairitu
                     Setumei(DataNO) = "Z座標"
                     DataNO += 1
                     IndexNO_PZ = 5
                 Else
-                    zatsu_H = 0
+                    Wid_Z = 0
                 End If
                 ReDim Preserve TMPWID(DataNO)
                 ReDim Preserve Setumei(DataNO)
                 ' With no column ticked, or all ticked widths zero or non-numeric, there is
                 ' nothing to draw, so no point is asked for.
-                If ZATSU3 + Zatsu_X + Zatsu_Y + Zatsu_Z + zatsu_H = 0 Then
+                If Wid_No + Wid_Name + Wid_X + Wid_Y + Wid_Z = 0 Then
                     'コントロールに記入がない
                     Aria_XYhyu = False
                     Exit Function
                 End If
                 Dim DATA_H_NO As Integer = 0
                 Dim SU_lo As Integer = 0
-                Dim TANIsa As String = ""
+                Dim str_Format As String = ""
                 If .ComboBox14.Text <> "無" Then
                     If .CheckBox10.Checked Then
                         ' This builds a .NET numeric format. With 3 digits, "N3" turns 12345.6789
                         ' into 12,345.679 with group separators, and "F3" gives 12345.679.
-                        TANIsa = "N" & .ComboBox14.Text
+                        str_Format = "N" & .ComboBox14.Text
                     Else
-                        TANIsa = "F" & .ComboBox14.Text
+                        str_Format = "F" & .ComboBox14.Text
                     End If
                 End If
                 Dim Zahyou_data_str As String = .TextBox1.Text
@@ -175,13 +175,13 @@ Partial Module Draw_CAD_VBA
                 ' 2, j runs 0 to 2, and the arrays get 4 rows including the header row.
                 Dim Zahyou_data_count As Integer = (Zahyou_data_str.Length - Zahyou_data_str.Replace(Zahyou_data_seq, "").Length) \ Zahyou_data_seq.Length
 
-                Dim atof As String() = Split(.TextBox1.Text, ",")
+                Dim ary As String() = Split(.TextBox1.Text, ",")
                 Dim RowHGT(Zahyou_data_count + 1) As Double
                 ReDim zahyou_data(Zahyou_data_count + 1, DataNO - 1)
                 RowHGT(DATA_H_NO) = Math.Abs(T_Width)
                 DATA_H_NO = 1
                 Dim ZAHYOU_H_NO As Integer = 0
-                Dim atono As Integer
+                Dim RowNo As Integer
                 For I = 0 To .DataGridView1.Columns.Count - 1
                     DATA_H_NO = 1
                     Select Case I
@@ -191,31 +191,31 @@ Partial Module Draw_CAD_VBA
                                     zahyou_data(0, ZAHYOU_H_NO) = Setumei(ZAHYOU_H_NO)
                                 End If
                                 ' Entries in TextBox1 are 1-based grid row numbers. An empty or
-                                ' non-numeric entry gives Val 0, so atono is -1 and the entry is
+                                ' non-numeric entry gives Val 0, so RowNo is -1 and the entry is
                                 ' skipped.
-                                atono = Val(atof(j)) - 1
-                                If (atono >= 0) Then
+                                RowNo = Val(ary(j)) - 1
+                                If (RowNo >= 0) Then
                                     ' Only rows with a value in grid column 1 take a table row.
                                     ' Every selected column tests this same cell, so all columns
                                     ' end with the same row count.
-                                    If .DataGridView1.Item(1, atono).Value <> Nothing Then
+                                    If .DataGridView1.Item(1, RowNo).Value <> Nothing Then
                                         RowHGT(DATA_H_NO) = Math.Abs(T_Width)
-                                        If IsDBNull(.DataGridView1.Item(I, atono).Value) = False And Not String.IsNullOrWhiteSpace(.DataGridView1.Item(I, atono).Value) Then
+                                        If IsDBNull(.DataGridView1.Item(I, RowNo).Value) = False And Not String.IsNullOrWhiteSpace(.DataGridView1.Item(I, RowNo).Value) Then
                                             Select Case I
                                                 Case IndexNO_P_NO, IndexNO_Tenmei
-                                                    Dim SatozahyouString As String = .DataGridView1.Item(I, atono).Value
-                                                    SatozahyouString = SatozahyouString.Trim
-                                                    zahyou_data(DATA_H_NO, ZAHYOU_H_NO) = SatozahyouString
+                                                    Dim zahyouString As String = .DataGridView1.Item(I, RowNo).Value
+                                                    zahyouString = zahyouString.Trim
+                                                    zahyou_data(DATA_H_NO, ZAHYOU_H_NO) = zahyouString
                                                 Case IndexNO_PX, IndexNO_PY, IndexNO_PZ
                                                     ' 座標値の場合
                                                     If .ComboBox14.Text <> "無" Then
-                                                        Dim satozahyou As Double
-                                                        satozahyou = RoundVB(Val(.DataGridView1.Item(I, atono).Value), Val(.ComboBox14.Text))
-                                                        zahyou_data(DATA_H_NO, ZAHYOU_H_NO) = satozahyou.ToString(TANIsa)
+                                                        Dim zahyou As Double
+                                                        zahyou = RoundVB(Val(.DataGridView1.Item(I, RowNo).Value), Val(.ComboBox14.Text))
+                                                        zahyou_data(DATA_H_NO, ZAHYOU_H_NO) = zahyou.ToString(str_Format)
                                                     Else
-                                                        Dim SatozahyouString As String = .DataGridView1.Item(I, atono).Value
-                                                        SatozahyouString = SatozahyouString.Trim
-                                                        zahyou_data(DATA_H_NO, ZAHYOU_H_NO) = SatozahyouString
+                                                        Dim zahyouString As String = .DataGridView1.Item(I, RowNo).Value
+                                                        zahyouString = zahyouString.Trim
+                                                        zahyou_data(DATA_H_NO, ZAHYOU_H_NO) = zahyouString
                                                     End If
                                             End Select
                                         End If
@@ -267,17 +267,17 @@ Partial Module Draw_CAD_VBA
                         ' straight at the point. The two products swap roles between the WCS and
                         ' UCS cases.
                         If ProcName = "bricscad" Then
-                            BaseObj1 = AcadTable(zero_pt, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, Ymoji_KUKAN, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
+                            BaseObj1 = AcadTable(zero_pt, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, rowH, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
                             TableObj_Change_InvUcsDirection(BaseObj1, MyPoint, 0, 0, Mycswcs, My_Inv_Ucs_Matrix)
                         Else
-                            BaseObj1 = AcadTable(MyPoint, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, Ymoji_KUKAN, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
+                            BaseObj1 = AcadTable(MyPoint, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, rowH, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
                         End If
 
                     Case True
                         If ProcName = "bricscad" Then
-                            BaseObj1 = AcadTable(MyPoint, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, Ymoji_KUKAN, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
+                            BaseObj1 = AcadTable(MyPoint, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, rowH, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
                         Else
-                            BaseObj1 = AcadTable(zero_pt, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, Ymoji_KUKAN, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
+                            BaseObj1 = AcadTable(zero_pt, zahyou_data, SU_lo, DataNO, RowHGT, TMPWID, rowH, mylayer, COlinNO, "ByLayer", LINtypeName, 1, TableStyle, BAI_Scale, bairitu, True, 1)
                             TableObj_Change_UcsDirection(BaseObj1, MyPoint, 0, 0, Mycswcs, Mycsucs)
                         End If
 

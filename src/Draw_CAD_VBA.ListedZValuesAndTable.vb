@@ -130,7 +130,7 @@ Partial Module Draw_CAD_VBA
                 ' 500 and metre coordinates give 2.5 × 500 × 0.001 = 1.25. A non-numeric scale
                 ' gives 0.
                 Dim txth As Double = Val(.ComboBox10.Text) * SCALE * kW 'テキスト高さ
-                Dim txtangle As Double = Val(.ComboBox11.Text) * SCALE * kW
+                Dim txtspace As Double = Val(.ComboBox11.Text) * SCALE * kW
 
                 Dim s_align As String  '文字位置
 
@@ -176,15 +176,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox8.Text
                     Case "上"
                         hxa = Val(0)
-                        hya = Val(txtangle)
+                        hya = Val(txtspace)
                     Case "下"
                         hxa = Val(0)
-                        hya = Val(-txtangle)
+                        hya = Val(-txtspace)
                     Case "左"
-                        hxa = Val(-txtangle)
+                        hxa = Val(-txtspace)
                         hya = Val(0)
                     Case "右"
-                        hxa = Val(txtangle)
+                        hxa = Val(txtspace)
                         hya = Val(0)
                 End Select
 
@@ -420,77 +420,77 @@ Partial Module Draw_CAD_VBA
                 noc4 = -1
                 noc5 = -1
 
-                Dim n As Double
-                Dim teimei As Double
-                Dim X2 As Double
-                Dim Y2 As Double
-                Dim ZZ2 As Double
+                Dim Wid_No As Double
+                Dim Wid_Name As Double
+                Dim Wid_X As Double
+                Dim Wid_Y As Double
+                Dim Wid_Z As Double
 
                 If .CheckBox1.Checked = True Then
-                    n = Val(.TextBox2.Text) * SCALE
-                    mD(s) = n * kW
+                    Wid_No = Val(.TextBox2.Text) * SCALE
+                    mD(s) = Wid_No * kW
                     strMD(s) = "番号"
                     s = s + 1
                     noc1 = 1
                 Else
-                    n = 0
+                    Wid_No = 0
                 End If
                 If .CheckBox2.Checked = True Then
-                    teimei = Val(.TextBox3.Text) * SCALE
-                    mD(s) = teimei * kW
+                    Wid_Name = Val(.TextBox3.Text) * SCALE
+                    mD(s) = Wid_Name * kW
                     strMD(s) = "点名"
                     s = s + 1
                     noc2 = 2
                 Else
-                    teimei = 0
+                    Wid_Name = 0
                 End If
                 If .CheckBox3.Checked = True Then
-                    X2 = Val(.TextBox4.Text) * SCALE
-                    mD(s) = X2 * kW
+                    Wid_X = Val(.TextBox4.Text) * SCALE
+                    mD(s) = Wid_X * kW
                     strMD(s) = "X座標"
                     s = s + 1
                     noc3 = 3
                 Else
-                    X2 = 0
+                    Wid_X = 0
                 End If
                 If .CheckBox4.Checked = True Then
-                    Y2 = Val(.TextBox5.Text) * SCALE
-                    mD(s) = Y2 * kW
+                    Wid_Y = Val(.TextBox5.Text) * SCALE
+                    mD(s) = Wid_Y * kW
                     strMD(s) = "Y座標"
                     s = s + 1
                     noc4 = 4
                 Else
-                    Y2 = 0
+                    Wid_Y = 0
                 End If
                 If .CheckBox5.Checked = True Then
-                    ZZ2 = Val(.TextBox6.Text) * SCALE
-                    mD(s) = ZZ2 * kW
+                    Wid_Z = Val(.TextBox6.Text) * SCALE
+                    mD(s) = Wid_Z * kW
                     strMD(s) = "Z座標"
                     s = s + 1
                     noc5 = 5
                 Else
-                    ZZ2 = 0
+                    Wid_Z = 0
                 End If
                 ReDim Preserve mD(0 To s - 1)
                 ReDim Preserve strMD(0 To s - 1)
 
                 '項目がすべて不使用ならば終了
-                If n + teimei + X2 + Y2 + ZZ2 = 0 Then
+                If Wid_No + Wid_Name + Wid_X + Wid_Y + Wid_Z = 0 Then
                     Return False
                 End If
 
                 Dim sc As Integer = 0
                 Dim noRow As Integer = 0
-                Dim str_json As String = ""
+                Dim str_Format As String = ""
 
-                ' str_json is a .NET numeric format string. "N" adds group separators and "F" does
+                ' str_Format is a .NET numeric format string. "N" adds group separators and "F" does
                 ' not. With ComboBox14 = "3", a rounded 12345.679 prints as "12,345.679" or
                 ' "12345.679" (separator per current culture).
                 If .ComboBox14.Text <> "無" Then
                     If .CheckBox10.Checked = True Then
-                        str_json = "N" & .ComboBox14.Text
+                        str_Format = "N" & .ComboBox14.Text
                     Else
-                        str_json = "F" & .ComboBox14.Text
+                        str_Format = "F" & .ComboBox14.Text
                     End If
                 End If
 
@@ -537,7 +537,7 @@ Partial Module Draw_CAD_VBA
                                                     Dim m_d As Double = Val(.DataGridView1.Item(v, i).Value)  '変換したm付データを格納
                                                     Dim tmp_d As Double
                                                     tmp_d = RoundVB(m_d, Val(.ComboBox14.Text))
-                                                    HT(sc, z) = tmp_d.ToString(str_json)
+                                                    HT(sc, z) = tmp_d.ToString(str_Format)
                                                 Else
                                                     Dim d_str As String  '文字列データ
                                                     d_str = .DataGridView1.Item(v, i).Value  '文字列データ
@@ -573,7 +573,7 @@ Partial Module Draw_CAD_VBA
 
                 '座標値表作図
                 Dim WcsM(,) As Double = MyGetWcsMatrix()
-                Dim uscM(,) As Double = MyGetUcsMatrix()
+                Dim UcsM(,) As Double = MyGetUcsMatrix()
                 Dim iUscM(,) As Double = MyGetInvUcsMatrix()
                 Dim sPoint(0 To 2) As Double
                 sPoint(0) = 0
@@ -582,7 +582,7 @@ Partial Module Draw_CAD_VBA
                 Dim UcsMcheck As Boolean = False
 
                 If .Check_Txt_Ucs.Checked = True Then
-                    If EqMatrix_4to4(WcsM, uscM) = False Then
+                    If EqMatrix_4to4(WcsM, UcsM) = False Then
                         UcsMcheck = True
                     End If
                 End If
@@ -601,7 +601,7 @@ Partial Module Draw_CAD_VBA
                         Acad_Table = AcadTable(point, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
                     Else
                         Acad_Table = AcadTable(sPoint, HT, noRow, s, HS, mD, rowH, orgLayer, orgColor, "ByLayer", orgLType, 1, orgTableSG, SCALE, kW, True, 1)
-                        TableObj_Change_UcsDirection(Acad_Table, point, 0, 0, WcsM, uscM)
+                        TableObj_Change_UcsDirection(Acad_Table, point, 0, 0, WcsM, UcsM)
                     End If
                 End If
 

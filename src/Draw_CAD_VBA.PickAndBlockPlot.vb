@@ -8,22 +8,22 @@ Partial Module Draw_CAD_VBA
 
         Dim nRowSel As Integer
         Dim Array1() As Double
-        Dim Str_Z As Double, Str_X As Double, Str_Y As Double, Str_ZR As Double, Str_ZX As Double, Str_ZY As Double, Str_ZZ As Double
-        Dim ProjRe As String
+        Dim WZ As Double, WX As Double, WY As Double, ZR As Double, ZX As Double, ZY As Double, ZZ As Double
+        Dim s_align As String
         Dim PointLen(1) As Double
         Dim xyPt As Double()
-        Dim DrwNam As String
-        Dim scaleX As Double
-        Dim scaleY As Double
+        Dim Unit_o As String
+        Dim Unit_Tani As Double
+        Dim SC As Double
         Dim NewPdSize As Object
-        Dim NonText As String = ""
-        Dim ColorInd As Integer = 0
-        Dim NonLay As String = ""
-        Dim NonCol As Integer = 0
-        Dim NonLin As String = ""
-        Dim CirLin As String = ""
+        Dim PtLay As String = ""
+        Dim PtCol As Integer = 0
+        Dim TxtLay As String = ""
+        Dim TxtCol As Integer = 0
+        Dim TxtLin As String = ""
+        Dim PtLin As String = ""
         Dim txtSt As String = ""
-        Dim Acad_Doc As Object = Nothing
+        Dim TxtStyle As Object = Nothing
         Dim PDSIZE As Object = Nothing
 
         If Form1.CheckBox8.Checked = True Then
@@ -73,17 +73,17 @@ Partial Module Draw_CAD_VBA
                     ' layer and colour set with linetype left current gives 1 + 3 = 4.
                     Select Case Longs1 + Longs2 + Longs3
                         Case 1, 6, 4, 9
-                            NonLay = .DataGridView4.Item(0, 0).Value
+                            TxtLay = .DataGridView4.Item(0, 0).Value
                     End Select
 
                     Select Case Longs1 + Longs2 + Longs3
                         Case 3, 4, 8, 9
-                            NonCol = SetColorIndex(.DataGridView4.Item(1, 0).Value.ToString)
+                            TxtCol = SetColorIndex(.DataGridView4.Item(1, 0).Value.ToString)
                     End Select
 
                     Select Case Longs1 + Longs2 + Longs3
                         Case 5, 6, 8, 9
-                            NonLin = .DataGridView4.Item(2, 0).Value
+                            TxtLin = .DataGridView4.Item(2, 0).Value
                     End Select
 
                     Longs1 = 0
@@ -112,17 +112,17 @@ Partial Module Draw_CAD_VBA
 
                     Select Case Longs1 + Longs2 + Longs3
                         Case 1, 6, 4, 9
-                            NonText = .DataGridView4.Item(0, 1).Value
+                            PtLay = .DataGridView4.Item(0, 1).Value
                     End Select
 
                     Select Case Longs1 + Longs2 + Longs3
                         Case 3, 4, 8, 9
-                            ColorInd = SetColorIndex(.DataGridView4.Item(1, 1).Value.ToString)
+                            PtCol = SetColorIndex(.DataGridView4.Item(1, 1).Value.ToString)
                     End Select
 
                     Select Case Longs1 + Longs2 + Longs3
                         Case 5, 6, 8, 9
-                            CirLin = .DataGridView4.Item(2, 1).Value
+                            PtLin = .DataGridView4.Item(2, 1).Value
                     End Select
                 End If
 
@@ -140,24 +140,24 @@ Partial Module Draw_CAD_VBA
                     End If
                 End If
 
-                Dim ProjWa As String
-                If .RadioButton3.Checked Then ProjWa = "mm" Else ProjWa = "m"  '投影座標の入力単位
-                If .RadioButton5.Checked Then DrwNam = "mm" : scaleX = 1 Else DrwNam = "m" : scaleX = 0.001 '作図上の単位
+                Dim Unit As String
+                If .RadioButton3.Checked Then Unit = "mm" Else Unit = "m"  '投影座標の入力単位
+                If .RadioButton5.Checked Then Unit_o = "mm" : Unit_Tani = 1 Else Unit_o = "m" : Unit_Tani = 0.001 '作図上の単位
 
-                scaleY = Val(.ComboBox1.Text)
+                SC = Val(.ComboBox1.Text)
                 ' For example, point size 2 at scale 500 gives 1000 when the drawing unit is mm
                 ' and 1 when it is m.
-                NewPdSize = (Val(.ComboBox3.Text) * scaleY) * scaleX
+                NewPdSize = (Val(.ComboBox3.Text) * SC) * Unit_Tani
 
                 '作図原点
-                Str_X = Val(.Text_WX.Text)
-                Str_Y = Val(.Text_WY.Text)
-                Str_Z = Val(.Text_WZ.Text)
+                WX = Val(.Text_WX.Text)
+                WY = Val(.Text_WY.Text)
+                WZ = Val(.Text_WZ.Text)
 
-                Str_ZR = Val(.Text_ZR.Text)
-                Str_ZX = Val(.Text_ZX.Text)
-                Str_ZY = Val(.Text_ZY.Text)
-                Str_ZZ = Val(.Text_ZZ.Text)
+                ZR = Val(.Text_ZR.Text)
+                ZX = Val(.Text_ZX.Text)
+                ZY = Val(.Text_ZY.Text)
+                ZZ = Val(.Text_ZZ.Text)
 
                 If .ComboBox2.Text = "点" Then
                     ' On gcad before version 25 the size is set by a typed command. The Ti pause
@@ -171,9 +171,9 @@ Partial Module Draw_CAD_VBA
                 End If
                 Array1 = New Double(2) {}
 
-                Acad_Doc = Adoc.ActiveTextStyle
+                TxtStyle = Adoc.ActiveTextStyle
 
-                Dim TrueorFalse As Boolean
+                Dim StyleFound As Boolean
 
                 If .CheckBox7.Checked = True AndAlso .DataGridView5.Item(0, 0).Value <> "現在文字スタイル" And .DataGridView5.Item(0, 0).Value <> "" Then
 
@@ -181,25 +181,25 @@ Partial Module Draw_CAD_VBA
                     'テキストスタイル新規採用
                     '文字挿入 2020.5.15 ?
                     If ProcName = "bricscad" Then
-                        TrueorFalse = False
+                        StyleFound = False
                         ' Here the named style is found by scanning the collection. If no style
                         ' matches, the thrown exception reaches the outer Catch, which shows the
                         ' error message and stops the picking.
-                        For Each Acad_Doc In Adoc.TextStyles
-                            If Acad_Doc.Name = txtSt Then
-                                TrueorFalse = True
+                        For Each TxtStyle In Adoc.TextStyles
+                            If TxtStyle.Name = txtSt Then
+                                StyleFound = True
                                 Exit For
                             End If
                         Next
-                        If TrueorFalse = False Then
+                        If StyleFound = False Then
                             Throw New ArgumentNullException
                         End If
                     Else
-                        Acad_Doc = Adoc.TextStyles(txtSt)
+                        TxtStyle = Adoc.TextStyles(txtSt)
                     End If
                 End If
 
-                GetTxtH(Acad_Doc)
+                GetTxtH(TxtStyle)
 
                 ' A text style with a fixed non-zero height stops the whole run before any point
                 ' is picked.
@@ -215,40 +215,40 @@ Partial Module Draw_CAD_VBA
 
                 ' PointLen(0) is the label height and PointLen(1) is the label offset distance,
                 ' both scaled the same way as the point size.
-                PointLen(0) = Val(.ComboBox6.Text) * scaleY * scaleX
-                PointLen(1) = Val(.ComboBox7.Text) * scaleY * scaleX
+                PointLen(0) = Val(.ComboBox6.Text) * SC * Unit_Tani
+                PointLen(1) = Val(.ComboBox7.Text) * SC * Unit_Tani
 
                 Dim x As Double, y As Double
                 Select Case .ComboBox5.Text
                     Case "下中心"
-                        ProjRe = "BC"
+                        s_align = "BC"
 
                     Case "中央"
-                        ProjRe = "MC"
+                        s_align = "MC"
 
                     Case "上中心"
-                        ProjRe = "TC"
+                        s_align = "TC"
 
                     Case "左下"
-                        ProjRe = "BL"
+                        s_align = "BL"
 
                     Case "左中央"
-                        ProjRe = "ML"
+                        s_align = "ML"
 
                     Case "左上"
-                        ProjRe = "TL"
+                        s_align = "TL"
 
                     Case "右下"
-                        ProjRe = "BR"
+                        s_align = "BR"
 
                     Case "右中央"
-                        ProjRe = "MR"
+                        s_align = "MR"
 
                     Case "右上"
-                        ProjRe = "TR"
+                        s_align = "TR"
 
                     Case Else
-                        ProjRe = "BL"
+                        s_align = "BL"
 
                 End Select
 
@@ -268,15 +268,15 @@ Partial Module Draw_CAD_VBA
 
                 End Select
 
-                Dim WcsakkoMatx As Double(,) = MyGetWcsMatrix()
-                Dim UcsakkoMatx As Double(,) = MyGetUcsMatrix()
+                Dim WcsMatx As Double(,) = MyGetWcsMatrix()
+                Dim UcsMatx As Double(,) = MyGetUcsMatrix()
                 Dim MoveA As Double() = {0, 0, 0}
-                Dim TrueorFalses As Boolean = False
+                Dim UcsChange As Boolean = False
 
                 ' When the UCS differs from the WCS, the label is created at the origin and then
                 ' moved and turned into the UCS.
-                If .Check_Txt_Ucs.Checked = True AndAlso EqMatrix_4to4(WcsakkoMatx, UcsakkoMatx) = False Then
-                    TrueorFalses = True
+                If .Check_Txt_Ucs.Checked = True AndAlso EqMatrix_4to4(WcsMatx, UcsMatx) = False Then
+                    UcsChange = True
                 End If
 
                 ' After every 100 picks the user is asked whether to go on. For example, the
@@ -310,28 +310,28 @@ Partial Module Draw_CAD_VBA
                         ' "無" means no rounding. Otherwise the number chosen there is passed to
                         ' RoundVB as the digit count.
                         If .ComboBox14.Text <> "無" Then
-                            Point_X = RoundVB(mmXY(DrwNam, ProjWa, survXY(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "X")) + Str_X, CInt(.ComboBox14.Text))
-                            Point_Y = RoundVB(mmXY(DrwNam, ProjWa, survXY(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "Y")) + Str_Y, CInt(.ComboBox14.Text))
-                            ' Z is measured from the drawing origin Str_ZZ, converted from drawing
-                            ' units to input units, and then shifted by the survey origin Str_Z.
-                            Point_Z = RoundVB(mmXY(DrwNam, ProjWa, Val(xyPt(2)) - Str_ZZ) + Str_Z, CInt(.ComboBox14.Text))
+                            Point_X = RoundVB(mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX, CInt(.ComboBox14.Text))
+                            Point_Y = RoundVB(mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY, CInt(.ComboBox14.Text))
+                            ' Z is measured from the drawing origin ZZ, converted from drawing
+                            ' units to input units, and then shifted by the survey origin WZ.
+                            Point_Z = RoundVB(mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ, CInt(.ComboBox14.Text))
                         Else
-                            Point_X = mmXY(DrwNam, ProjWa, survXY(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "X")) + Str_X
-                            Point_Y = mmXY(DrwNam, ProjWa, survXY(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "Y")) + Str_Y
-                            Point_Z = mmXY(DrwNam, ProjWa, Val(xyPt(2)) - Str_ZZ) + Str_Z
+                            Point_X = mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX
+                            Point_Y = mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY
+                            Point_Z = mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ
 
                         End If
 
                     Else
 
                         If .ComboBox14.Text <> "無" Then
-                            Point_X = RoundVB(mmXY(DrwNam, ProjWa, mathXY_Load(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "X")) + Str_X, CInt(.ComboBox14.Text))
-                            Point_Y = RoundVB(mmXY(DrwNam, ProjWa, mathXY_Load(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "Y")) + Str_Y, CInt(.ComboBox14.Text))
-                            Point_Z = RoundVB(mmXY(DrwNam, ProjWa, Val(xyPt(2)) - Str_ZZ) + Str_Z, CInt(.ComboBox14.Text))
+                            Point_X = RoundVB(mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX, CInt(.ComboBox14.Text))
+                            Point_Y = RoundVB(mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY, CInt(.ComboBox14.Text))
+                            Point_Z = RoundVB(mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ, CInt(.ComboBox14.Text))
                         Else
-                            Point_X = mmXY(DrwNam, ProjWa, mathXY_Load(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "X")) + Str_X
-                            Point_Y = mmXY(DrwNam, ProjWa, mathXY_Load(Str_ZX, Str_ZY, Val(xyPt(0)), Val(xyPt(1)), Str_ZR, "Y")) + Str_Y
-                            Point_Z = mmXY(DrwNam, ProjWa, Val(xyPt(2)) - Str_ZZ) + Str_Z
+                            Point_X = mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX
+                            Point_Y = mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY
+                            Point_Z = mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ
                         End If
 
                     End If
@@ -346,10 +346,10 @@ Partial Module Draw_CAD_VBA
 
                     If .CheckBox8.Checked = True Then
                         If .ComboBox2.Text = "円" Then
-                            AcadCircle(xyPt, NewPdSize / 2, NonText, ColorInd, "ByLayer", CirLin, 1, 0)
+                            AcadCircle(xyPt, NewPdSize / 2, PtLay, PtCol, "ByLayer", PtLin, 1, 0)
 
                         ElseIf .ComboBox2.Text = "点" Then
-                            AcadDBPoint(xyPt, NonText, ColorInd, 0)
+                            AcadDBPoint(xyPt, PtLay, PtCol, 0)
                         End If
                     End If
                     Dim Text As String = inputText & inputName
@@ -359,14 +359,14 @@ Partial Module Draw_CAD_VBA
                         Array1(1) = xyPt(1)
                         Array1(2) = xyPt(2)
                         Dim TxtObj As Object
-                        If TrueorFalses = False Then
+                        If UcsChange = False Then
                             Array1(0) = xyPt(0) + x
                             Array1(1) = xyPt(1) + y
                             Array1(2) = xyPt(2)
-                            TxtObj = TextPlot(Array1, Text, PointLen(0), 0, NonLay, NonCol, ProjRe, 1, txtSt, 1)
+                            TxtObj = TextPlot(Array1, Text, PointLen(0), 0, TxtLay, TxtCol, s_align, 1, txtSt, 1)
                         Else
-                            TxtObj = TextPlot(MoveA, Text, PointLen(0), 0, NonLay, NonCol, ProjRe, 1, txtSt, 1)
-                            TxtObj_Change_UcsDirection(TxtObj, Array1, x, y, WcsakkoMatx, UcsakkoMatx)
+                            TxtObj = TextPlot(MoveA, Text, PointLen(0), 0, TxtLay, TxtCol, s_align, 1, txtSt, 1)
+                            TxtObj_Change_UcsDirection(TxtObj, Array1, x, y, WcsMatx, UcsMatx)
                         End If
                         TxtObj = Nothing
                     End If

@@ -77,22 +77,22 @@ Partial Module Draw_CAD_VBA
                 End If
 
                 '単位タイプチェック
-                Dim Unit_Type As String '単位タイプ_図面表示
-                If .RadioButton3.Checked = True Then Unit_Type = "mm" Else Unit_Type = "m"
-                Dim Unit_Xy_Type As String '単位タイプ_指定座標値
-                Dim Coeff As Double '指定座標値換算
-                ' Coeff is 1 for mm input and 0.001 for m input.
-                If .RadioButton5.Checked = True Then Unit_Xy_Type = "mm" : Coeff = 1 Else Unit_Xy_Type = "m" : Coeff = 0.001
+                Dim Unit As String '単位タイプ_測量座標
+                If .RadioButton3.Checked = True Then Unit = "mm" Else Unit = "m"
+                Dim Unit_o As String '単位タイプ_図面
+                Dim Coeff As Double '図面単位換算
+                ' Coeff is 1 for a mm drawing and 0.001 for a m drawing.
+                If .RadioButton5.Checked = True Then Unit_o = "mm" : Coeff = 1 Else Unit_o = "m" : Coeff = 0.001
 
-                Dim Oft_X As Double
-                Oft_X = Val(.ComboBox1.Text)
+                Dim SC As Double
+                SC = Val(.ComboBox1.Text)
 
-                Dim bt11 As Double '文字高さ
-                Dim bt13 As Double '文字逃げ
-                ' Example: 2.5 × 500 × 0.001 = 1.25 for height 2.5, ComboBox1 = 500 and metre
-                ' input.
-                bt11 = Val(.ComboBox6.Text) * Oft_X * Coeff
-                bt13 = Val(.ComboBox7.Text) * Oft_X * Coeff
+                Dim TH As Double '文字高さ
+                Dim TP As Double '文字逃げ
+                ' Example: 2.5 × 500 × 0.001 = 1.25 for height 2.5, ComboBox1 = 500 and a metre
+                ' drawing.
+                TH = Val(.ComboBox6.Text) * SC * Coeff
+                TP = Val(.ComboBox7.Text) * SC * Coeff
 
                 '基点
                 Dim Base_Point As String
@@ -144,22 +144,22 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox4.Text
                     Case "上"
                         OffsetX = Val(0)
-                        OffsetY = Val(bt13)
+                        OffsetY = Val(TP)
                     Case "下"
                         OffsetX = Val(0)
-                        OffsetY = Val(-bt13)
+                        OffsetY = Val(-TP)
                     Case "左"
-                        OffsetX = Val(-bt13)
+                        OffsetX = Val(-TP)
                         OffsetY = Val(0)
                     Case "右"
-                        OffsetX = Val(bt13)
+                        OffsetX = Val(TP)
                         OffsetY = Val(0)
                 End Select
 
                 ' Reused for every row; all three components are rewritten before each use.
-                Dim p_() As Double = New Double(2) {}
-                Dim a11 As Double(,) = Acad_Vba_Tool.MyGetWcsMatrix
-                Dim b11 As Double(,) = Acad_Vba_Tool.MyGetUcsMatrix
+                Dim Txt_Point() As Double = New Double(2) {}
+                Dim WcsM As Double(,) = Acad_Vba_Tool.MyGetWcsMatrix
+                Dim UcsM As Double(,) = Acad_Vba_Tool.MyGetUcsMatrix
                 ' Stays at the origin; in UCS mode the text is created here and then moved into
                 ' place.
                 Dim ucs_txt_rep(2) As Double: 'UCS座標に作図
@@ -174,7 +174,7 @@ Partial Module Draw_CAD_VBA
                 If .Check_Txt_Ucs.Checked = True Then
                     ' Conversion is used only when it is requested and the UCS actually differs
                     ' from the WCS.
-                    If Acad_Vba_Tool.EqMatrix_4to4(a11, b11) = False Then Ucs_Chg_Typ = True
+                    If Acad_Vba_Tool.EqMatrix_4to4(WcsM, UcsM) = False Then Ucs_Chg_Typ = True
                 End If
 
                 '無縮尺のため点名称の変換は下記で処理する
@@ -183,44 +183,44 @@ Partial Module Draw_CAD_VBA
                     ' blank after trimming.
                     If .DataGridView1.Item(1, i).Value <> Nothing And
                       .DataGridView1.Item(2, i).Value <> Nothing Then
-                        Dim CharM_11 As String = .DataGridView1.Item(2, i).Value
+                        Dim PtName As String = .DataGridView1.Item(2, i).Value
                         Dim zx, zy, zz As Double
                         ' Left-handed input goes through survXY, otherwise mathXY. The rotation
                         ' centre is added after the unit conversion, in drawing units.
                         If .RadioButton9.Checked = True Then '左手
-                            zx = mmXY(Unit_Type, Unit_Xy_Type, survXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "X")) + OffsetX + Rx
+                            zx = mmXY(Unit, Unit_o, survXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "X")) + OffsetX + Rx
 
-                            zy = mmXY(Unit_Type, Unit_Xy_Type, survXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "Y")) + OffsetY + Ry
+                            zy = mmXY(Unit, Unit_o, survXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "Y")) + OffsetY + Ry
 
-                            zz = mmXY(Unit_Type, Unit_Xy_Type, Val(.DataGridView1.Item(5, i).Value) - Wz) + Rz
+                            zz = mmXY(Unit, Unit_o, Val(.DataGridView1.Item(5, i).Value) - Wz) + Rz
                         Else                                      '右手系（初期値）
-                            zx = mmXY(Unit_Type, Unit_Xy_Type, mathXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "X")) + OffsetX + Rx
+                            zx = mmXY(Unit, Unit_o, mathXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "X")) + OffsetX + Rx
 
-                            zy = mmXY(Unit_Type, Unit_Xy_Type, mathXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "Y")) + OffsetY + Ry
+                            zy = mmXY(Unit, Unit_o, mathXY(Wx, Wy, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), Rot, "Y")) + OffsetY + Ry
 
-                            zz = mmXY(Unit_Type, Unit_Xy_Type, Val(.DataGridView1.Item(5, i).Value) - Wz) + Rz
+                            zz = mmXY(Unit, Unit_o, Val(.DataGridView1.Item(5, i).Value) - Wz) + Rz
                         End If
 
-                        p_(0) = zx
-                        p_(1) = zy
-                        p_(2) = zz
-                        CharM_11 = Trim(CharM_11)
-                        If CharM_11 <> "" Then
+                        Txt_Point(0) = zx
+                        Txt_Point(1) = zy
+                        Txt_Point(2) = zz
+                        PtName = Trim(PtName)
+                        If PtName <> "" Then
                             ' The plane option flattens every label to Z = 0.
-                            If .RadioButton17.Checked = True Then p_(2) = 0.0 '平面選択
-                            Dim AcadObj_11 '変数を定義
+                            If .RadioButton17.Checked = True Then Txt_Point(2) = 0.0 '平面選択
+                            Dim TxtObj '変数を定義
                             If Ucs_Chg_Typ = False Then 'UCS変換
-                                AcadObj_11 = Acad_Vba_Tool.TextPlot(p_, CharM_11, bt11, 0, Lay_Name, Col_Index, Base_Point, 1, TextStyle_Name, 1)
+                                TxtObj = Acad_Vba_Tool.TextPlot(Txt_Point, PtName, TH, 0, Lay_Name, Col_Index, Base_Point, 1, TextStyle_Name, 1)
                             Else
-                                AcadObj_11 = Acad_Vba_Tool.TextPlot(ucs_txt_rep, CharM_11, bt11, 0, Lay_Name, Col_Index, Base_Point, 1, TextStyle_Name, 1)
+                                TxtObj = Acad_Vba_Tool.TextPlot(ucs_txt_rep, PtName, TH, 0, Lay_Name, Col_Index, Base_Point, 1, TextStyle_Name, 1)
                                 ' The offset is removed here because TxtObj_Change_UcsDirection
                                 ' receives it separately.
-                                p_(0) = zx - OffsetX
-                                p_(1) = zy - OffsetY
-                                Acad_Vba_Tool.TxtObj_Change_UcsDirection(AcadObj_11, p_, OffsetX, OffsetY, a11, b11)
+                                Txt_Point(0) = zx - OffsetX
+                                Txt_Point(1) = zy - OffsetY
+                                Acad_Vba_Tool.TxtObj_Change_UcsDirection(TxtObj, Txt_Point, OffsetX, OffsetY, WcsM, UcsM)
                             End If
                             ' Drops the reference to the drawing object before the next row.
-                            AcadObj_11 = Nothing
+                            TxtObj = Nothing
                         End If
                     End If
                 Next

@@ -64,28 +64,28 @@ Partial Module Draw_CAD_VBA
                 End If
             End If
 
-            Dim Text_WX_Form As String
-            Dim Text_WY_Form As String
+            Dim Unit As String
+            Dim Unit_o As String
             If F1.RadioButton3.Checked = True Then
-                Text_WX_Form = "mm"
+                Unit = "mm"
             Else
-                Text_WX_Form = "m"
+                Unit = "m"
             End If
-            Dim gf3 As Double
+            Dim Unit_Tani As Double
             If F1.RadioButton5.Checked = True Then
-                Text_WY_Form = "mm"
-                gf3 = 1
+                Unit_o = "mm"
+                Unit_Tani = 1
             Else
-                Text_WY_Form = "m"
-                gf3 = 0.001
+                Unit_o = "m"
+                Unit_Tani = 0.001
             End If
 
             ' Val reads only a leading number, so text that is not a number gives 0.
-            Dim TZ As Double = Val(F1.ComboBox1.Text)
+            Dim SC As Double = Val(F1.ComboBox1.Text)
 
-            ' Point size is scaled by TZ and converted to drawing units; e.g. size 2, scale 500
+            ' Point size is scaled by SC and converted to drawing units; e.g. size 2, scale 500
             ' and metres gives 2 * 500 * 0.001 = 1.
-            Dim PDSIZE As Object = Val(F1.ComboBox3.Text) * TZ * gf3
+            Dim PDSIZE As Object = Val(F1.ComboBox3.Text) * SC * Unit_Tani
 
             Dim WX As Double = Val(F1.Text_WX.Text)
             Dim WY As Double = Val(F1.Text_WY.Text)
@@ -120,15 +120,15 @@ Partial Module Draw_CAD_VBA
                     Dim DATA_WZ As Double
 
                     If F1.RadioButton9.Checked = True Then
-                        DATA_WX = mmXY(Text_WX_Form, Text_WY_Form, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
-                        DATA_WY = mmXY(Text_WX_Form, Text_WY_Form, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
+                        DATA_WX = mmXY(Unit, Unit_o, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
+                        DATA_WY = mmXY(Unit, Unit_o, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
                         ' Elevation is taken relative to the base WZ, converted like X and Y, then
                         ' shifted by ZZ.
-                        DATA_WZ = mmXY(Text_WX_Form, Text_WY_Form, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
+                        DATA_WZ = mmXY(Unit, Unit_o, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
                     Else
-                        DATA_WX = mmXY(Text_WX_Form, Text_WY_Form, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
-                        DATA_WY = mmXY(Text_WX_Form, Text_WY_Form, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
-                        DATA_WZ = mmXY(Text_WX_Form, Text_WY_Form, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
+                        DATA_WX = mmXY(Unit, Unit_o, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
+                        DATA_WY = mmXY(Unit, Unit_o, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
+                        DATA_WZ = mmXY(Unit, Unit_o, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
                     End If
 
                     DATA_Pnt(0) = DATA_WX
@@ -246,17 +246,17 @@ Partial Module Draw_CAD_VBA
             Dim ZY As Double = Val(F1.Text_ZY.Text)
             Dim ZZ As Double = Val(F1.Text_ZZ.Text)
 
-            Dim Text_WX_Form As String
-            Dim Text_WY_Form As String
+            Dim Unit As String
+            Dim Unit_o As String
             If F1.RadioButton3.Checked = True Then
-                Text_WX_Form = "mm"
+                Unit = "mm"
             Else
-                Text_WX_Form = "m"
+                Unit = "m"
             End If
             If F1.RadioButton5.Checked = True Then
-                Text_WY_Form = "mm"
+                Unit_o = "mm"
             Else
-                Text_WY_Form = "m"
+                Unit_o = "m"
             End If
 
             Dim Line_flg = 0
@@ -278,13 +278,13 @@ Partial Module Draw_CAD_VBA
                     Dim DATA_WZ As Double
 
                     If F1.RadioButton9.Checked = True Then
-                        DATA_WX = mmXY(Text_WX_Form, Text_WY_Form, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
-                        DATA_WY = mmXY(Text_WX_Form, Text_WY_Form, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
-                        DATA_WZ = mmXY(Text_WX_Form, Text_WY_Form, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
+                        DATA_WX = mmXY(Unit, Unit_o, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
+                        DATA_WY = mmXY(Unit, Unit_o, survXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
+                        DATA_WZ = mmXY(Unit, Unit_o, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
                     Else
-                        DATA_WX = mmXY(Text_WX_Form, Text_WY_Form, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
-                        DATA_WY = mmXY(Text_WX_Form, Text_WY_Form, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
-                        DATA_WZ = mmXY(Text_WX_Form, Text_WY_Form, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
+                        DATA_WX = mmXY(Unit, Unit_o, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "X")) + ZX
+                        DATA_WY = mmXY(Unit, Unit_o, mathXY(WX, WY, Val(F1.DataGridView1.Item(3, m).Value), Val(F1.DataGridView1.Item(4, m).Value), ZR, "Y")) + ZY
+                        DATA_WZ = mmXY(Unit, Unit_o, Val(F1.DataGridView1.Item(5, m).Value) - WZ) + ZZ
                     End If
 
                     If F1.RadioButton17.Checked = True Then

@@ -98,76 +98,76 @@ Partial Module Draw_CAD_VBA
                     Exit Function
                 End If
 
-                Dim Kei_N As Double
+                Dim Unit_Tani As Double
 
-                Dim Uke_D As String
-                Dim Uke_D2 As String
+                Dim Unit As String
+                Dim Unit_o As String
 
                 If .RadioButton3.Checked = True Then
-                    Uke_D = "mm"
+                    Unit = "mm"
                 Else
-                    Uke_D = "m"
+                    Unit = "m"
                 End If
 
                 If .RadioButton5.Checked = True Then
-                    Uke_D2 = "mm"
+                    Unit_o = "mm"
 
-                    ' Kei_N is 1 for mm output and 0.001 for m output. It scales the text size and
+                    ' Unit_Tani is 1 for mm output and 0.001 for m output. It scales the text size and
                     ' offset entered in mm.
-                    Kei_N = 1
+                    Unit_Tani = 1
                 Else
-                    Uke_D2 = "m"
+                    Unit_o = "m"
 
-                    Kei_N = 0.001
+                    Unit_Tani = 0.001
                 End If
 
-                Dim MDR As Double
-                Dim TanKei5 As Double
+                Dim SC As Double
+                Dim Txt_H As Double
 
-                Dim TanKei6 As Double
+                Dim Txt_Space As Double
 
-                MDR = Val(.ComboBox1.Text)
-                ' For example, a text size of 2.5 at scale 100 with metre output (Kei_N 0.001)
+                SC = Val(.ComboBox1.Text)
+                ' For example, a text size of 2.5 at scale 100 with metre output (Unit_Tani 0.001)
                 ' gives 2.5*100*0.001 = 0.25.
-                TanKei5 = Val(.ComboBox10.Text) * MDR * Kei_N
+                Txt_H = Val(.ComboBox10.Text) * SC * Unit_Tani
 
-                TanKei6 = Val(.ComboBox11.Text) * MDR * Kei_N
+                Txt_Space = Val(.ComboBox11.Text) * SC * Unit_Tani
 
-                Dim トランスネーム1 As String = ""
+                Dim s_align As String = ""
                 Select Case .ComboBox9.Text
                     Case "下中心"
-                        トランスネーム1 = "BC"
+                        s_align = "BC"
                     Case "中央"
-                        トランスネーム1 = "MC"
+                        s_align = "MC"
                     Case "上中心"
-                        トランスネーム1 = "TC"
+                        s_align = "TC"
                     Case "左下"
-                        トランスネーム1 = "BL"
+                        s_align = "BL"
                     Case "左中央"
-                        トランスネーム1 = "ML"
+                        s_align = "ML"
                     Case "左上"
-                        トランスネーム1 = "TL"
+                        s_align = "TL"
                     Case "右下"
-                        トランスネーム1 = "BR"
+                        s_align = "BR"
                     Case "右中央"
-                        トランスネーム1 = "MR"
+                        s_align = "MR"
                     Case "右上"
-                        トランスネーム1 = "TR"
+                        s_align = "TR"
                     ' Any unrecognised justification falls back to bottom-left.
                     Case Else
-                        トランスネーム1 = "BL"
+                        s_align = "BL"
                 End Select
 
-                Dim 土WX As Double
-                Dim 土WY As Double
-                Dim 土WZ As Double
+                Dim 原点WX As Double
+                Dim 原点WY As Double
+                Dim 原点WZ As Double
                 Dim ZtxtR As Double
                 Dim ZtxtX1 As Double
                 Dim ZtxtY1 As Double
                 Dim ZtxtZ1 As Double
-                土WX = Val(.Text_WX.Text)
-                土WY = Val(.Text_WY.Text)
-                土WZ = Val(.Text_WZ.Text)
+                原点WX = Val(.Text_WX.Text)
+                原点WY = Val(.Text_WY.Text)
+                原点WZ = Val(.Text_WZ.Text)
                 ZtxtR = Val(.Text_ZR.Text)
                 ZtxtX1 = Val(.Text_ZX.Text)
                 ZtxtY1 = Val(.Text_ZY.Text)
@@ -180,15 +180,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox8.Text
                     Case "上"
                         ZX2 = Val(0)
-                        ZY2 = Val(TanKei6)
+                        ZY2 = Val(Txt_Space)
                     Case "下"
                         ZX2 = Val(0)
-                        ZY2 = Val(-TanKei6)
+                        ZY2 = Val(-Txt_Space)
                     Case "左"
-                        ZX2 = Val(-TanKei6)
+                        ZX2 = Val(-Txt_Space)
                         ZY2 = Val(0)
                     Case "右"
-                        ZX2 = Val(TanKei6)
+                        ZX2 = Val(Txt_Space)
                         ZY2 = Val(0)
                 End Select
 
@@ -199,7 +199,7 @@ Partial Module Draw_CAD_VBA
 
                 Dim WMatrix_R As Double(,) = MyGetWcsMatrix()
                 Dim UMatrix_R As Double(,) = MyGetUcsMatrix()
-                Dim Uke_0 As Double() = {0, 0, 0}
+                Dim zero_pt As Double() = {0, 0, 0}
 
                 Dim Ucs_Chk As Boolean = False 'ユーザーUCS・ＷＣＳ判定用
                 ' Ucs_Chk is True only when the option is on and the UCS matrix differs from the
@@ -224,15 +224,15 @@ Partial Module Draw_CAD_VBA
                             ' The ZX2 and ZtxtX1 offsets are added after mmXY, so they are not
                             ' unit-converted. RadioButton9 selects survXY, and otherwise mathXY is
                             ' used.
-                            NX = mmXY(Uke_D, Uke_D2, survXY(土WX, 土WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "X")) + ZX2 + ZtxtX1
-                            NY = mmXY(Uke_D, Uke_D2, survXY(土WX, 土WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "Y")) + ZY2 + ZtxtY1
-                            ' Z is the elevation relative to 土WZ. The ZtxtZ1 offset is added after
+                            NX = mmXY(Unit, Unit_o, survXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "X")) + ZX2 + ZtxtX1
+                            NY = mmXY(Unit, Unit_o, survXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "Y")) + ZY2 + ZtxtY1
+                            ' Z is the elevation relative to 原点WZ. The ZtxtZ1 offset is added after
                             ' the unit conversion, so it is in drawing units.
-                            NZ = mmXY(Uke_D, Uke_D2, Val(.DataGridView1.Item(5, i).Value) - 土WZ) + ZtxtZ1
+                            NZ = mmXY(Unit, Unit_o, Val(.DataGridView1.Item(5, i).Value) - 原点WZ) + ZtxtZ1
                         Else
-                            NX = mmXY(Uke_D, Uke_D2, mathXY(土WX, 土WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "X")) + ZX2 + ZtxtX1
-                            NY = mmXY(Uke_D, Uke_D2, mathXY(土WX, 土WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "Y")) + ZY2 + ZtxtY1
-                            NZ = mmXY(Uke_D, Uke_D2, Val(.DataGridView1.Item(5, i).Value) - 土WZ) + ZtxtZ1
+                            NX = mmXY(Unit, Unit_o, mathXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "X")) + ZX2 + ZtxtX1
+                            NY = mmXY(Unit, Unit_o, mathXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, i).Value), Val(.DataGridView1.Item(4, i).Value), ZtxtR, "Y")) + ZY2 + ZtxtY1
+                            NZ = mmXY(Unit, Unit_o, Val(.DataGridView1.Item(5, i).Value) - 原点WZ) + ZtxtZ1
                         End If
 
 
@@ -255,9 +255,9 @@ Partial Module Draw_CAD_VBA
                             ' TxtObj_Change_UcsDirection. The point passed has the ZX2/ZY2 offset
                             ' removed, and the offset is passed separately.
                             If Ucs_Chk = False Then
-                                Obj_A = (TextPlot(Array_0, txtstr, TanKei5, 0, TxtLayer, TxtColor, トランスネーム1, 1, TxtStyleName, 1))
+                                Obj_A = (TextPlot(Array_0, txtstr, Txt_H, 0, TxtLayer, TxtColor, s_align, 1, TxtStyleName, 1))
                             Else
-                                Obj_A = (TextPlot(Uke_0, txtstr, TanKei5, 0, TxtLayer, TxtColor, トランスネーム1, 1, TxtStyleName, 1))
+                                Obj_A = (TextPlot(zero_pt, txtstr, Txt_H, 0, TxtLayer, TxtColor, s_align, 1, TxtStyleName, 1))
                                 Array_0(0) = (NX) - ZX2
                                 Array_0(1) = (NY) - ZY2
                                 Call TxtObj_Change_UcsDirection(Obj_A, Array_0, ZX2, ZY2, WMatrix_R, UMatrix_R)
@@ -313,51 +313,51 @@ Partial Module Draw_CAD_VBA
             With Form1
 
 
-                Dim MDR As Double
+                Dim SC As Double
                 Dim TanKei3 As Object
 
-                MDR = Val(.ComboBox1.Text)
-                TanKei3 = Val(.ComboBox3.Text) * MDR
+                SC = Val(.ComboBox1.Text)
+                TanKei3 = Val(.ComboBox3.Text) * SC
 
                 Dim ZtxtX1 As Double
                 Dim ZtxtY1 As Double
                 Dim ZtxtZ1 As Double
-                Dim 土WX As Double
-                Dim 土WY As Double
-                Dim 土WZ As Double
+                Dim 原点WX As Double
+                Dim 原点WY As Double
+                Dim 原点WZ As Double
                 Dim ZtxtR As Double
 
-                土WX = Val(.Text_WX.Text)
-                土WY = Val(.Text_WY.Text)
-                土WZ = Val(.Text_WZ.Text)
+                原点WX = Val(.Text_WX.Text)
+                原点WY = Val(.Text_WY.Text)
+                原点WZ = Val(.Text_WZ.Text)
                 ZtxtR = Val(.Text_ZR.Text)
                 ZtxtX1 = Val(.Text_ZX.Text)
                 ZtxtY1 = Val(.Text_ZY.Text)
                 ZtxtZ1 = Val(.Text_ZZ.Text)
-                Dim Uke_D As String
-                Dim Uke_D2 As String
+                Dim Unit As String
+                Dim Unit_o As String
 
 
                 If .RadioButton3.Checked = True Then
-                    Uke_D = "mm"
+                    Unit = "mm"
                 Else
-                    Uke_D = "m"
+                    Unit = "m"
                 End If
 
                 If .RadioButton5.Checked = True Then
-                    Uke_D2 = "mm"
+                    Unit_o = "mm"
 
                 Else
-                    Uke_D2 = "m"
+                    Unit_o = "m"
 
                 End If
 
 
                 Dim 選択 As String = .TextBox1.Text
                 Dim 特定 As String = ","
-                ' 文字数 counts the commas, so the loop runs once per entry. For example, "3,7,12"
+                ' カンマ数 counts the commas, so the loop runs once per entry. For example, "3,7,12"
                 ' has 2 commas, so i runs 0 to 2.
-                Dim 文字数 As Integer = (選択.Length - (選択.Replace(特定, "")).Length) \ 特定.Length
+                Dim カンマ数 As Integer = (選択.Length - (選択.Replace(特定, "")).Length) \ 特定.Length
                 Dim 選択分割() As String = Split(.TextBox1.Text, ",")
 
                 Dim st0 As Integer
@@ -370,7 +370,7 @@ Partial Module Draw_CAD_VBA
                 Dim st4 As Double = 0
                 Dim stSet As Boolean = False
 
-                For i As Integer = 0 To 文字数
+                For i As Integer = 0 To カンマ数
 
 
                     ' Entries are 1-based row numbers. A blank or non-numeric entry gives Val 0,
@@ -379,11 +379,11 @@ Partial Module Draw_CAD_VBA
 
                     If st0 >= 0 AndAlso .DataGridView1.Item(1, st0).Value <> Nothing Then
                         If .RadioButton9.Checked = True Then
-                            ZoomX = mmXY(Uke_D, Uke_D2, survXY(土WX, 土WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "X")) + ZtxtX1
-                            ZoomY = mmXY(Uke_D, Uke_D2, survXY(土WX, 土WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "Y")) + ZtxtY1
+                            ZoomX = mmXY(Unit, Unit_o, survXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "X")) + ZtxtX1
+                            ZoomY = mmXY(Unit, Unit_o, survXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "Y")) + ZtxtY1
                         Else
-                            ZoomX = mmXY(Uke_D, Uke_D2, mathXY(土WX, 土WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "X")) + ZtxtX1
-                            ZoomY = mmXY(Uke_D, Uke_D2, mathXY(土WX, 土WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "Y")) + ZtxtY1
+                            ZoomX = mmXY(Unit, Unit_o, mathXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "X")) + ZtxtX1
+                            ZoomY = mmXY(Unit, Unit_o, mathXY(原点WX, 原点WY, Val(.DataGridView1.Item(3, st0).Value), Val(.DataGridView1.Item(4, st0).Value), ZtxtR, "Y")) + ZtxtY1
                         End If
 
                         If stSet = False Then
@@ -413,19 +413,19 @@ Partial Module Draw_CAD_VBA
 
                 ' The zoom window runs from the max corner to the min corner at Z=0, built only
                 ' from the point positions.
-                Dim coods1 As Double() = New Double(2) {}
-                Dim coods2 As Double() = New Double(2) {}
+                Dim coords1 As Double() = New Double(2) {}
+                Dim coords2 As Double() = New Double(2) {}
 
-                coods1(0) = (st3)
-                coods1(1) = (st4)
-                coods1(2) = CDbl(0)
+                coords1(0) = (st3)
+                coords1(1) = (st4)
+                coords1(2) = CDbl(0)
 
 
-                coods2(0) = (st1)
-                coods2(1) = (st2)
-                coods2(2) = CDbl(0)
+                coords2(0) = (st1)
+                coords2(1) = (st2)
+                coords2(2) = CDbl(0)
 
-                Adoc.Application.ZoomWindow(coods1, coods2)
+                Adoc.Application.ZoomWindow(coords1, coords2)
             End With
 
         Catch ex As Exception

@@ -46,34 +46,34 @@ Module Draw_CAD_VBA
             DGVCmbCol.Name = "Column10"
 
             '色セット
-            Dim Dgvrenzoku12 As New DataGridViewComboBoxColumn
-            Dgvrenzoku12.Items.Add("現在色")
-            Dgvrenzoku12.Items.Add("ByLayer")
-            Dgvrenzoku12.Items.Add("ByBlock")
+            Dim DGVCmbCol11 As New DataGridViewComboBoxColumn
+            DGVCmbCol11.Items.Add("現在色")
+            DGVCmbCol11.Items.Add("ByLayer")
+            DGVCmbCol11.Items.Add("ByBlock")
             For i = 1 To 255 Step 1
                 ' Colour numbers 1 to 255 are added as strings, as LoadSS restores them, so the
                 ' cells compare with "現在色" like the other items.
-                Dgvrenzoku12.Items.Add(CStr(i))
+                DGVCmbCol11.Items.Add(CStr(i))
             Next
 
-            Dgvrenzoku12.DisplayStyleForCurrentCellOnly = True
-            Dgvrenzoku12.DataPropertyName = "Column11"
-            .Columns.Insert(.Columns("Column11").Index, Dgvrenzoku12)
+            DGVCmbCol11.DisplayStyleForCurrentCellOnly = True
+            DGVCmbCol11.DataPropertyName = "Column11"
+            .Columns.Insert(.Columns("Column11").Index, DGVCmbCol11)
             .Columns.Remove("Column11")
-            Dgvrenzoku12.Name = "Column11"
+            DGVCmbCol11.Name = "Column11"
 
             '線種
-            Dim sysColumn13 As New DataGridViewComboBoxColumn
-            sysColumn13.Items.Add("現在線種")
-            sysColumn13.Items.Add("ByLayer")
-            sysColumn13.Items.Add("ByBlock")
-            sysColumn13.Items.Add("CONTINUOUS")
+            Dim DGVCmbCol12 As New DataGridViewComboBoxColumn
+            DGVCmbCol12.Items.Add("現在線種")
+            DGVCmbCol12.Items.Add("ByLayer")
+            DGVCmbCol12.Items.Add("ByBlock")
+            DGVCmbCol12.Items.Add("CONTINUOUS")
 
-            sysColumn13.DisplayStyleForCurrentCellOnly = True
-            sysColumn13.DataPropertyName = "Column12"
-            .Columns.Insert(.Columns("Column12").Index, sysColumn13)
+            DGVCmbCol12.DisplayStyleForCurrentCellOnly = True
+            DGVCmbCol12.DataPropertyName = "Column12"
+            .Columns.Insert(.Columns("Column12").Index, DGVCmbCol12)
             .Columns.Remove("Column12")
-            sysColumn13.Name = "Column12"
+            DGVCmbCol12.Name = "Column12"
 
             .Columns(0).HeaderText = "画層"
             .Columns(1).HeaderText = "色"
@@ -90,11 +90,11 @@ Module Draw_CAD_VBA
             ' Extra_Gaso also assumes this count, because it never sets RowCount.
             .RowCount = 8
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
-            Dim horei As Integer
-            For horei = 0 To 2 Step 1
-                .Columns(horei).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                .Columns(horei).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
-                .Columns(horei).DefaultCellStyle.WrapMode = DataGridViewTriState.False
+            Dim col As Integer
+            For col = 0 To 2 Step 1
+                .Columns(col).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                .Columns(col).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+                .Columns(col).DefaultCellStyle.WrapMode = DataGridViewTriState.False
             Next
             .Rows(0).HeaderCell.Value = "点名称"
             .Rows(1).HeaderCell.Value = "プロット点"
@@ -243,17 +243,17 @@ Module Draw_CAD_VBA
                 DGVCmbCol.Name = "Column10"
 
                 '線種
-                Dim sysColumn13 As New DataGridViewComboBoxColumn
-                sysColumn13.Items.Add("現在線種")
-                For Each hei In Adoc.Linetypes
-                    sysColumn13.Items.Add(hei.Name)
+                Dim DGVCmbCol12 As New DataGridViewComboBoxColumn
+                DGVCmbCol12.Items.Add("現在線種")
+                For Each ltype In Adoc.Linetypes
+                    DGVCmbCol12.Items.Add(ltype.Name)
                 Next
 
-                sysColumn13.DisplayStyleForCurrentCellOnly = True
-                sysColumn13.DataPropertyName = "Column12"
-                .Columns.Insert(.Columns("Column12").Index, sysColumn13)
+                DGVCmbCol12.DisplayStyleForCurrentCellOnly = True
+                DGVCmbCol12.DataPropertyName = "Column12"
+                .Columns.Insert(.Columns("Column12").Index, DGVCmbCol12)
                 .Columns.Remove("Column12")
-                sysColumn13.Name = "Column12"
+                DGVCmbCol12.Name = "Column12"
 
                 .Columns(0).HeaderText = "画層"
                 .Columns(1).HeaderText = "色"

@@ -1076,7 +1076,7 @@ Module FormSetVBA
             ' DpiX / 120 scales the column widths set below. At 96 DPI the factor is 0.8, so 230
             ' becomes 184. At 120 DPI the widths are used as written.
             Dim g As Graphics = Form1.Panel2.CreateGraphics()
-            Dim strVer As Double = g.DpiX / 120
+            Dim k As Double = g.DpiX / 120
             g.Dispose()
             Try
                 With Form1
@@ -1303,9 +1303,9 @@ Module FormSetVBA
                                             End Select
 
                                             With dgv
-                                                .Columns(0).Width = CInt(230 * strVer)
-                                                .Columns(1).Width = CInt(100 * strVer)
-                                                .Columns(2).Width = CInt(170 * strVer)
+                                                .Columns(0).Width = CInt(230 * k)
+                                                .Columns(1).Width = CInt(100 * k)
+                                                .Columns(2).Width = CInt(170 * k)
                                                 For i = 0 To 2
                                                     '  *** HeaderCellの設定 ***
                                                     .Columns(i).
@@ -1367,7 +1367,7 @@ Module FormSetVBA
                                             End Select
 
                                             With dgv
-                                                .Columns(0).Width = CInt(150 * strVer)
+                                                .Columns(0).Width = CInt(150 * k)
                                                 .Columns(0).
                                                     HeaderCell.Style.Alignment =
                                                         DataGridViewContentAlignment.MiddleCenter

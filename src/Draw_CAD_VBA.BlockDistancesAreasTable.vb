@@ -216,8 +216,8 @@ Partial Module Draw_CAD_VBA
                                 End If
 
                                 ' Each result is used as a row index into DataGridView1.
-                                Dim NP1 As Integer = CInt(Val(SearchText(Form1.DataGridView1, shukei1, 1)))
-                                Dim NP2 As Integer = CInt(Val(SearchText(Form1.DataGridView1, shukei2, 1)))
+                                Dim NP1 As Integer = SearchText(Form1.DataGridView1, shukei1, 1)
+                                Dim NP2 As Integer = SearchText(Form1.DataGridView1, shukei2, 1)
                                 Dim X1 As Double = Val(Form1.DataGridView1.Item(3, NP1).Value)
                                 Dim Y1 As Double = Val(Form1.DataGridView1.Item(4, NP1).Value)
                                 Dim Z1 As Double = Val(Form1.DataGridView1.Item(5, NP1).Value)
@@ -390,8 +390,8 @@ Partial Module Draw_CAD_VBA
                                             shukei2 = Wstr(BB + 1).Trim()
                                         End If
 
-                                        NP1 = CInt(Val(SearchText(.DataGridView1, shukei1, 1)))
-                                        NP2 = CInt(Val(SearchText(.DataGridView1, shukei2, 1)))
+                                        NP1 = SearchText(.DataGridView1, shukei1, 1)
+                                        NP2 = SearchText(.DataGridView1, shukei2, 1)
                                         ' Area gets columns 3 and 4, X and Y, as GaiDist reads them.
                                         Dim X1 As Double = Val(.DataGridView1.Item(3, NP1).Value)
                                         Y1 = Val(.DataGridView1.Item(4, NP1).Value)

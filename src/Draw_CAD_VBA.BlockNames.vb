@@ -114,8 +114,8 @@ Partial Module Draw_CAD_VBA
 
                 Dim Moji_scale As Double    '文字の大きさ
                 Dim Moji_H As Double        '文字の大きさ規定値
-                Moji_scale = CDbl(Val(.ComboBox1.Text))      '文字倍数　１  
-                Moji_H = CDbl(Val(.ComboBox15.Text))     '文字の大きさ規定値　2.5ｍｍ
+                Moji_scale = Val(.ComboBox1.Text)      '文字倍数　１  
+                Moji_H = Val(.ComboBox15.Text)     '文字の大きさ規定値　2.5ｍｍ
                 ' For example, 2.5 × 1 × 0.001 = 0.0025 when lengths are in m. Val gives 0 for
                 ' non-numeric text, which makes the height 0.
                 Txt_H = Moji_H * Moji_scale * Zu_scale      '文字の大きさ = 2.5 * 1 * 1（ｍｍ縮尺）
@@ -150,14 +150,14 @@ Partial Module Draw_CAD_VBA
                 Dim aX As Double       '補正値
                 Dim aY As Double
                 Dim aZ As Double
-                xx = CDbl(Val(.Text_WX.Text))           '作業補正座標
-                xy = CDbl(Val(.Text_WY.Text))
-                xz = CDbl(Val(.Text_WZ.Text))
-                aX = CDbl(Val(.Text_ZX.Text))           '座標移動値
-                aY = CDbl(Val(.Text_ZY.Text))
-                aZ = CDbl(Val(.Text_ZZ.Text))
+                xx = Val(.Text_WX.Text)           '作業補正座標
+                xy = Val(.Text_WY.Text)
+                xz = Val(.Text_WZ.Text)
+                aX = Val(.Text_ZX.Text)           '座標移動値
+                aY = Val(.Text_ZY.Text)
+                aZ = Val(.Text_ZZ.Text)
                 Dim Kaku As Double      '傾斜角度
-                Kaku = CDbl(Val(.Text_ZR.Text))         '図面の座標補正　傾斜補正
+                Kaku = Val(.Text_ZR.Text)         '図面の座標補正　傾斜補正
 
                 Dim DrwPtB() As String = DrwPNo.Split(","c)
                 Dim DrwPtC As Integer = DrwPtB.ToArray().Length
@@ -212,7 +212,7 @@ Partial Module Draw_CAD_VBA
                             DrwNo = Split(Mozi1, ",") '図面座標
                             For i1 = 0 To UBound(DrwNo)
                                 i3 = DrwNo(i1).Trim
-                                i4 = CInt(Val(SearchText(.DataGridView1, i3, 1)))   '調査座標番号
+                                i4 = SearchText(.DataGridView1, i3, 1)   '調査座標番号
                                 ' Only the X/Y conversion differs between the branches. Z is
                                 ' always the elevation minus xz, converted by units, plus aZ.
                                 If .RadioButton9.Checked = True Then
@@ -245,9 +245,9 @@ Partial Module Draw_CAD_VBA
                                     Dim Lz As Double
                                     Dim varRet As Object
 
-                                    Lx = RoundVB((PTA / PTR), "8")    'X座標
-                                    Ly = RoundVB((PTB / PTR), "8")    'Y座標
-                                    Lz = RoundVB((PTC / PTR), "8")    'Z座標
+                                    Lx = RoundVB(PTA / PTR, 8)    'X座標
+                                    Ly = RoundVB(PTB / PTR, 8)    'Y座標
+                                    Lz = RoundVB(PTC / PTR, 8)    'Z座標
 
                                     Pt1(0) = Lx
                                     Pt1(1) = Ly

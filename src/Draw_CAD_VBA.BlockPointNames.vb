@@ -66,7 +66,7 @@ Partial Module Draw_CAD_VBA
                             ' A missing style name ends up in the Catch below, so the run reports
                             ' an error and returns False.
                             If TextStyleFound = False Then
-                                Throw (New System.ArgumentNullException())
+                                Throw New System.ArgumentNullException()
                             End If
                         Else
                             TxtStyle = Adoc.TextStyles(TexStyleName)
@@ -146,17 +146,17 @@ Partial Module Draw_CAD_VBA
                 ' Any other direction leaves both offsets at zero.
                 Select Case .ComboBox4.Text
                     Case "上"
-                        Offsetpx = Val(0)
-                        Offsetpy = Val(PTTextSpace)
+                        Offsetpx = 0
+                        Offsetpy = PTTextSpace
                     Case "下"
-                        Offsetpx = Val(0)
-                        Offsetpy = Val(-PTTextSpace)
+                        Offsetpx = 0
+                        Offsetpy = -PTTextSpace
                     Case "左"
-                        Offsetpx = Val(-PTTextSpace)
-                        Offsetpy = Val(0)
+                        Offsetpx = -PTTextSpace
+                        Offsetpy = 0
                     Case "右"
-                        Offsetpx = Val(PTTextSpace)
-                        Offsetpy = Val(0)
+                        Offsetpx = PTTextSpace
+                        Offsetpy = 0
                 End Select
 
                 ' Distinct drops repeated point names, so each label is drawn once.
@@ -197,19 +197,19 @@ Partial Module Draw_CAD_VBA
                             ' RadioButton9 chooses survey-axis conversion, otherwise math-axis;
                             ' both rotate by CenterR about CenterE/CenterN.
                             If .RadioButton9.Checked Then
-                                MoveEN_X = mmXY(PtunitIn, PtunitOut, survXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_X = mmXY(PtunitIn, PtunitOut, survXY(CenterE, CenterN, Val(.DataGridView1.Item(3, Index).Value), Val(.DataGridView1.Item(4, Index).Value),
                                                                             CenterR, "X")) + Offsetpx + ObjctPx
-                                MoveEN_Y = mmXY(PtunitIn, PtunitOut, survXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_Y = mmXY(PtunitIn, PtunitOut, survXY(CenterE, CenterN, Val(.DataGridView1.Item(3, Index).Value), Val(.DataGridView1.Item(4, Index).Value),
                                                                             CenterR, "Y")) + Offsetpy + ObjctPy
                                 ' Height is taken relative to CenterZ before the unit change and
                                 ' the object Z shift.
-                                MoveEN_Z = mmXY(PtunitIn, PtunitOut, Val((.DataGridView1.Item(5, Index).Value)) - CenterZ) + ObjctPz
+                                MoveEN_Z = mmXY(PtunitIn, PtunitOut, Val(.DataGridView1.Item(5, Index).Value) - CenterZ) + ObjctPz
                             Else
-                                MoveEN_X = mmXY(PtunitIn, PtunitOut, mathXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_X = mmXY(PtunitIn, PtunitOut, mathXY(CenterE, CenterN, Val(.DataGridView1.Item(3, Index).Value), Val(.DataGridView1.Item(4, Index).Value),
                                                                             CenterR, "X")) + Offsetpx + ObjctPx
-                                MoveEN_Y = mmXY(PtunitIn, PtunitOut, mathXY(CenterE, CenterN, Val((.DataGridView1.Item(3, Index).Value)), Val((.DataGridView1.Item(4, Index).Value)),
+                                MoveEN_Y = mmXY(PtunitIn, PtunitOut, mathXY(CenterE, CenterN, Val(.DataGridView1.Item(3, Index).Value), Val(.DataGridView1.Item(4, Index).Value),
                                                                             CenterR, "Y")) + Offsetpy + ObjctPy
-                                MoveEN_Z = mmXY(PtunitIn, PtunitOut, Val((.DataGridView1.Item(5, Index).Value)) - CenterZ) + ObjctPz
+                                MoveEN_Z = mmXY(PtunitIn, PtunitOut, Val(.DataGridView1.Item(5, Index).Value) - CenterZ) + ObjctPz
                             End If
                             Txt_Point(0) = MoveEN_X
                             Txt_Point(1) = MoveEN_Y

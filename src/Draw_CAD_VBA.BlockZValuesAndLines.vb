@@ -25,7 +25,6 @@ Partial Module Draw_CAD_VBA
         Dim TxtCol As Integer = 0
         Dim TxtLtype As String = ""
 
-        Dim k As Object = Nothing
         Dim TxtStyle As Object = Nothing
 
         Dim DrwTxtStyle As String = ""
@@ -172,17 +171,17 @@ Partial Module Draw_CAD_VBA
 
                 Select Case .ComboBox8.Text
                     Case "上"
-                        Shift_X = Val(0)
-                        Shift_Y = Val(wf_BunShiftZ)
+                        Shift_X = 0
+                        Shift_Y = wf_BunShiftZ
                     Case "下"
-                        Shift_X = Val(0)
-                        Shift_Y = Val(-wf_BunShiftZ)
+                        Shift_X = 0
+                        Shift_Y = -wf_BunShiftZ
                     Case "左"
-                        Shift_X = Val(-wf_BunShiftZ)
-                        Shift_Y = Val(0)
+                        Shift_X = -wf_BunShiftZ
+                        Shift_Y = 0
                     Case "右"
-                        Shift_X = Val(wf_BunShiftZ)
-                        Shift_Y = Val(0)
+                        Shift_X = wf_BunShiftZ
+                        Shift_Y = 0
                     ' Any other entry leaves Shift_X and Shift_Y at their default 0.
                     Case Else
                 End Select
@@ -435,7 +434,7 @@ Partial Module Draw_CAD_VBA
 
                             For j = 0 To UBound(WK_Str_SPL)
                                 strPTNO = WK_Str_SPL(j).Trim
-                                Kai_SUm = CInt(Val(SearchText(.DataGridView1, strPTNO, 1)))
+                                Kai_SUm = SearchText(.DataGridView1, strPTNO, 1)
 
                                 If .RadioButton9.Checked = True Then
                                     PLWK = mmXY(H_tani1, H_tani2, survXY(JTen, STen, Val(.DataGridView1.Item(3, Kai_SUm).Value), Val(.DataGridView1.Item(4, Kai_SUm).Value), roll_, "X")) + xZure

@@ -139,10 +139,10 @@ Partial Module Draw_CAD_VBA
 
                 ' This Select has no Else, so any other direction text leaves TX1 and TX2 at 0.
                 Select Case .ComboBox4.Text
-                    Case "上" : TX1 = Val(0) : TX2 = Val(TP)
-                    Case "下" : TX1 = Val(0) : TX2 = Val(-TP)
-                    Case "左" : TX1 = Val(-TP) : TX2 = Val(0)
-                    Case "右" : TX1 = Val(TP) : TX2 = Val(0)
+                    Case "上" : TX1 = 0 : TX2 = TP
+                    Case "下" : TX1 = 0 : TX2 = -TP
+                    Case "左" : TX1 = -TP : TX2 = 0
+                    Case "右" : TX1 = TP : TX2 = 0
                 End Select
 
                 Dim B() As String, OPL, SSS As String, Lcnt As Integer

@@ -175,17 +175,17 @@ Partial Module Draw_CAD_VBA
                 ' Any other ComboBox8 text leaves both offsets at 0.
                 Select Case .ComboBox8.Text
                     Case "上"
-                        hxa = Val(0)
-                        hya = Val(txtspace)
+                        hxa = 0
+                        hya = txtspace
                     Case "下"
-                        hxa = Val(0)
-                        hya = Val(-txtspace)
+                        hxa = 0
+                        hya = -txtspace
                     Case "左"
-                        hxa = Val(-txtspace)
-                        hya = Val(0)
+                        hxa = -txtspace
+                        hya = 0
                     Case "右"
-                        hxa = Val(txtspace)
-                        hya = Val(0)
+                        hxa = txtspace
+                        hya = 0
                 End Select
 
                 'Z座標値テキストの内容

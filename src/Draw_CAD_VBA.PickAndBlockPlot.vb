@@ -131,15 +131,6 @@ Partial Module Draw_CAD_VBA
                     nRowSel = c.RowIndex
                 Next
 
-                If .ComboBox14.Text <> "無" Then
-                    Dim Hiketa As String
-                    If .CheckBox10.Checked Then
-                        Hiketa = "N" & .ComboBox14.Text
-                    Else
-                        Hiketa = "F" & .ComboBox14.Text
-                    End If
-                End If
-
                 Dim Unit As String
                 If .RadioButton3.Checked Then Unit = "mm" Else Unit = "m"  '投影座標の入力単位
                 If .RadioButton5.Checked Then Unit_o = "mm" : Unit_Tani = 1 Else Unit_o = "m" : Unit_Tani = 0.001 '作図上の単位
@@ -255,16 +246,16 @@ Partial Module Draw_CAD_VBA
                 'オフセット
                 Select Case .ComboBox4.Text
                     Case "上"
-                        x = Val(0) : y = Val(PointLen(1))
+                        x = 0 : y = PointLen(1)
 
                     Case "下"
-                        x = Val(0) : y = Val(-PointLen(1))
+                        x = 0 : y = -PointLen(1)
 
                     Case "左"
-                        x = Val(-PointLen(1)) : y = Val(0)
+                        x = -PointLen(1) : y = 0
 
                     Case "右"
-                        x = Val(PointLen(1)) : y = Val(0)
+                        x = PointLen(1) : y = 0
 
                 End Select
 
@@ -310,28 +301,28 @@ Partial Module Draw_CAD_VBA
                         ' "無" means no rounding. Otherwise the number chosen there is passed to
                         ' RoundVB as the digit count.
                         If .ComboBox14.Text <> "無" Then
-                            Point_X = RoundVB(mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX, CInt(.ComboBox14.Text))
-                            Point_Y = RoundVB(mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY, CInt(.ComboBox14.Text))
+                            Point_X = RoundVB(mmXY(Unit_o, Unit, survXY(ZX, ZY, xyPt(0), xyPt(1), ZR, "X")) + WX, CInt(.ComboBox14.Text))
+                            Point_Y = RoundVB(mmXY(Unit_o, Unit, survXY(ZX, ZY, xyPt(0), xyPt(1), ZR, "Y")) + WY, CInt(.ComboBox14.Text))
                             ' Z is measured from the drawing origin ZZ, converted from drawing
                             ' units to input units, and then shifted by the survey origin WZ.
-                            Point_Z = RoundVB(mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ, CInt(.ComboBox14.Text))
+                            Point_Z = RoundVB(mmXY(Unit_o, Unit, xyPt(2) - ZZ) + WZ, CInt(.ComboBox14.Text))
                         Else
-                            Point_X = mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX
-                            Point_Y = mmXY(Unit_o, Unit, survXY(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY
-                            Point_Z = mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ
+                            Point_X = mmXY(Unit_o, Unit, survXY(ZX, ZY, xyPt(0), xyPt(1), ZR, "X")) + WX
+                            Point_Y = mmXY(Unit_o, Unit, survXY(ZX, ZY, xyPt(0), xyPt(1), ZR, "Y")) + WY
+                            Point_Z = mmXY(Unit_o, Unit, xyPt(2) - ZZ) + WZ
 
                         End If
 
                     Else
 
                         If .ComboBox14.Text <> "無" Then
-                            Point_X = RoundVB(mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX, CInt(.ComboBox14.Text))
-                            Point_Y = RoundVB(mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY, CInt(.ComboBox14.Text))
-                            Point_Z = RoundVB(mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ, CInt(.ComboBox14.Text))
+                            Point_X = RoundVB(mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, xyPt(0), xyPt(1), ZR, "X")) + WX, CInt(.ComboBox14.Text))
+                            Point_Y = RoundVB(mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, xyPt(0), xyPt(1), ZR, "Y")) + WY, CInt(.ComboBox14.Text))
+                            Point_Z = RoundVB(mmXY(Unit_o, Unit, xyPt(2) - ZZ) + WZ, CInt(.ComboBox14.Text))
                         Else
-                            Point_X = mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "X")) + WX
-                            Point_Y = mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, Val(xyPt(0)), Val(xyPt(1)), ZR, "Y")) + WY
-                            Point_Z = mmXY(Unit_o, Unit, Val(xyPt(2)) - ZZ) + WZ
+                            Point_X = mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, xyPt(0), xyPt(1), ZR, "X")) + WX
+                            Point_Y = mmXY(Unit_o, Unit, mathXY_Load(ZX, ZY, xyPt(0), xyPt(1), ZR, "Y")) + WY
+                            Point_Z = mmXY(Unit_o, Unit, xyPt(2) - ZZ) + WZ
                         End If
 
                     End If

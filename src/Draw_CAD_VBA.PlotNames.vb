@@ -143,17 +143,17 @@ Partial Module Draw_CAD_VBA
                 ' If the direction matches none of these, both offsets stay 0.
                 Select Case .ComboBox4.Text
                     Case "上"
-                        OffsetX = Val(0)
-                        OffsetY = Val(TP)
+                        OffsetX = 0
+                        OffsetY = TP
                     Case "下"
-                        OffsetX = Val(0)
-                        OffsetY = Val(-TP)
+                        OffsetX = 0
+                        OffsetY = -TP
                     Case "左"
-                        OffsetX = Val(-TP)
-                        OffsetY = Val(0)
+                        OffsetX = -TP
+                        OffsetY = 0
                     Case "右"
-                        OffsetX = Val(TP)
-                        OffsetY = Val(0)
+                        OffsetX = TP
+                        OffsetY = 0
                 End Select
 
                 ' Reused for every row; all three components are rewritten before each use.

@@ -98,7 +98,7 @@ Partial Module Draw_CAD_VBA
             If F1.ComboBox2.Text = "点" Then
                 ' On this path PDSIZE is set by a typed command, and the sleep of Ti milliseconds
                 ' lets it finish before points are added.
-                If ProcName = "gcad" = True And FileMajorVer < 25 Then
+                If ProcName = "gcad" And FileMajorVer < 25 Then
                     Adoc.SendCommand("PDSIZE" & vbCr & PDSIZE.ToString & vbCr)
                     System.Threading.Thread.Sleep(Ti)
                 Else
@@ -162,7 +162,7 @@ Partial Module Draw_CAD_VBA
         Finally
 
             Try
-                If ProcName = "gcad" = True And FileMajorVer < 25 Then
+                If ProcName = "gcad" And FileMajorVer < 25 Then
                     ' If reading PDSIZE failed, PDSIZE_Set is Nothing and this throws; the empty
                     ' Catch keeps that from hiding the original result.
                     Adoc.SendCommand("PDSIZE" & vbCr & PDSIZE_Set.ToString & vbCr)
@@ -187,7 +187,7 @@ Partial Module Draw_CAD_VBA
         Dim SBL10 As Object = Nothing
 
         Try
-            If ProcName = "gcad" = True And FileMajorVer < 25 Then
+            If ProcName = "gcad" And FileMajorVer < 25 Then
                 Try
                     ' The set has a fixed name. If adding it fails, the leftover set is deleted so
                     ' the next run can create it, and this run stops.
@@ -333,7 +333,7 @@ Partial Module Draw_CAD_VBA
                     LwPlinePlot(DATA_Pnt_ALL, A_Layer1, A_ColorIndex1, "ByLayer", A_Linetype1, 1, False, 0)
                 Else
                     ReDim Preserve DATA_Pnt_ALL(array_cnt - 1)
-                    If ProcName = "gcad" = True And FileMajorVer < 25 Then
+                    If ProcName = "gcad" And FileMajorVer < 25 Then
                         Dim LWFlg As Boolean = False
                         Gcad21_Pline3DPlot(SBL10, DATA_Pnt_ALL, A_Layer1, A_ColorIndex1, "ByLayer", A_Linetype1, 1, False, LWFlg, 0)
                         ' LWFlg is checked after the call, and True is reported as a failed
@@ -353,14 +353,14 @@ Partial Module Draw_CAD_VBA
             End If
 
             F1 = Nothing
-            If ProcName = "gcad" = True And FileMajorVer < 25 Then
+            If ProcName = "gcad" And FileMajorVer < 25 Then
                 ' Deleting the set after drawing frees its fixed name for the next run.
                 SBL10.Delete() 'gcadの場合、作図後に選択解除
             End If
 
         Catch ex As Exception
             Windows.Forms.MessageBox.Show("結線作図中にエラーが発生しました。", "結線作図エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            If ProcName = "gcad" = True And FileMajorVer < 25 Then
+            If ProcName = "gcad" And FileMajorVer < 25 Then
                 ' SBL10 is still Nothing if the error came before the set was added.
                 If SBL10 IsNot Nothing Then
                     SBL10.Delete()

@@ -179,17 +179,17 @@ Partial Module Draw_CAD_VBA
                 ' no offset.
                 Select Case .ComboBox8.Text
                     Case "上"
-                        ZX2 = Val(0)
-                        ZY2 = Val(Txt_Space)
+                        ZX2 = 0
+                        ZY2 = Txt_Space
                     Case "下"
-                        ZX2 = Val(0)
-                        ZY2 = Val(-Txt_Space)
+                        ZX2 = 0
+                        ZY2 = -Txt_Space
                     Case "左"
-                        ZX2 = Val(-Txt_Space)
-                        ZY2 = Val(0)
+                        ZX2 = -Txt_Space
+                        ZY2 = 0
                     Case "右"
-                        ZX2 = Val(Txt_Space)
-                        ZY2 = Val(0)
+                        ZX2 = Txt_Space
+                        ZY2 = 0
                 End Select
 
                 Dim Array_0 As Double()
@@ -313,12 +313,6 @@ Partial Module Draw_CAD_VBA
             With Form1
 
 
-                Dim SC As Double
-                Dim TanKei3 As Object
-
-                SC = Val(.ComboBox1.Text)
-                TanKei3 = Val(.ComboBox3.Text) * SC
-
                 Dim ZtxtX1 As Double
                 Dim ZtxtY1 As Double
                 Dim ZtxtZ1 As Double
@@ -418,12 +412,12 @@ Partial Module Draw_CAD_VBA
 
                 coords1(0) = (st3)
                 coords1(1) = (st4)
-                coords1(2) = CDbl(0)
+                coords1(2) = 0
 
 
                 coords2(0) = (st1)
                 coords2(1) = (st2)
-                coords2(2) = CDbl(0)
+                coords2(2) = 0
 
                 Adoc.Application.ZoomWindow(coords1, coords2)
             End With

@@ -7,9 +7,9 @@ Module Draw_CAD_VBA
     Public NonNo As String = ""     '非表示点名称
     Public inputText As String = "T-"   'キー入力点名称
     Public Ti As Integer            'インデックス
-    Public XyNO As Integer = "1"     '縦横表示選択
+    Public XyNO As Integer = 1     '登録する点番
     Public inputName As String = "1" '点名称選択
-    Public InpuNON As Integer = "0" '非表示点選択
+    Public InpuNON As Integer = 0 '点番入力の有無
 
 
     ''' <summary>

@@ -14,7 +14,7 @@ Partial Module Draw_CAD_VBA
     Function GaiDist()
         ''============================文字スタイルの高さデフォルト取得
         Dim Rota0 As Double
-        Dim DistStr As String = ""
+        Dim DistLay As String = ""
         Dim DistColr As Integer = 0
         Dim DistLT As String = ""
         Dim DistStyle As String = ""
@@ -48,7 +48,7 @@ Partial Module Draw_CAD_VBA
                     Dim SEQ As Integer = lyr + Col + Lin
 
                     If SEQ = 1 Or SEQ = 6 Or SEQ = 4 Or SEQ = 9 Then
-                        DistStr = .DataGridView4.Item(0, 7).Value
+                        DistLay = .DataGridView4.Item(0, 7).Value
                     End If
                     ' Colour is taken for every sum that contains the 3: that is 3, 4, 8 and 9.
                     If SEQ = 3 OrElse SEQ = 4 OrElse SEQ = 8 OrElse SEQ = 9 Then
@@ -275,7 +275,7 @@ Partial Module Draw_CAD_VBA
                                 If UCSBOOL = False Then
                                     ' Rota0 is read after TxtPtCal as the label's rotation.
                                     AlgPT = TxtPtCal(IX1, IY1, IZ1, IX2, IY2, IZ2, AlgBasePt(0), AlgBasePt(1), AlgBasePt(2), DistWsiz, DistDis - DistWsiz, Rota0, 0, Nothing, Nothing)
-                                    PTLink = TextPlot(AlgPT, PtDist, DistWsiz, 0, DistStr, DistColr, JXY, 1, DistStyle, 1)
+                                    PTLink = TextPlot(AlgPT, PtDist, DistWsiz, 0, DistLay, DistColr, JXY, 1, DistStyle, 1)
                                     PTLink.Rotation = Rota0
                                 Else
                                     AlgPT = TxtPtCal(IX1, IY1, IZ1, IX2, IY2, IZ2, AlgBasePt(0), AlgBasePt(1), AlgBasePt(2), DistWsiz, DistDis - DistWsiz, Rota0, 0, BCS, ACS)
@@ -283,7 +283,7 @@ Partial Module Draw_CAD_VBA
                                     ' undone, and it is rotated about the origin before being
                                     ' moved. Moving it first would make the rotation swing it
                                     ' about the wrong point.
-                                    PTLink = TextPlot(TpOrg, PtDist, DistWsiz, 0, DistStr, DistColr, JXY, 1, DistStyle, 1)
+                                    PTLink = TextPlot(TpOrg, PtDist, DistWsiz, 0, DistLay, DistColr, JXY, 1, DistStyle, 1)
                                     Dim LinkNormal As Object = PTLink.Normal
                                     OCS = MyGetOcsMatrix(LinkNormal)
                                     If EqMatrix_4to4(ACS, OCS) = False Then

@@ -138,11 +138,11 @@ Partial Module Draw_CAD_VBA
                     HRate = 0.001
                 End If
 
-                Dim S_top As Double = Val(.ComboBox1.Text)
+                Dim SC As Double = Val(.ComboBox1.Text)
                 ' For example, an entry of 2.5 at scale 500 in m units gives 2.5 * 500 * 0.001 =
                 ' 1.25. Val returns 0 for non-numeric text, so an empty scale gives no shift.
-                Dim wf_BunShift As Double = Val(.ComboBox10.Text) * S_top * HRate
-                Dim wf_BunShiftZ As Double = Val(.ComboBox11.Text) * S_top * HRate
+                Dim wf_TxtH As Double = Val(.ComboBox10.Text) * SC * HRate
+                Dim wf_TxtSpace As Double = Val(.ComboBox11.Text) * SC * HRate
 
                 Dim TxtAtt As String
                 Select Case .ComboBox9.Text
@@ -172,15 +172,15 @@ Partial Module Draw_CAD_VBA
                 Select Case .ComboBox8.Text
                     Case "上"
                         Shift_X = 0
-                        Shift_Y = wf_BunShiftZ
+                        Shift_Y = wf_TxtSpace
                     Case "下"
                         Shift_X = 0
-                        Shift_Y = -wf_BunShiftZ
+                        Shift_Y = -wf_TxtSpace
                     Case "左"
-                        Shift_X = -wf_BunShiftZ
+                        Shift_X = -wf_TxtSpace
                         Shift_Y = 0
                     Case "右"
-                        Shift_X = wf_BunShiftZ
+                        Shift_X = wf_TxtSpace
                         Shift_Y = 0
                     ' Any other entry leaves Shift_X and Shift_Y at their default 0.
                     Case Else
@@ -256,12 +256,12 @@ Partial Module Draw_CAD_VBA
                             ' UCS mode applies only when the option is on and the UCS differs from
                             ' the WCS. Otherwise the text is drawn directly at the point.
                             If wf_UcsMode = False Then
-                                WK_VBA = TextPlot(wf_SCoordXY, str_DAN, wf_BunShift, 0, TxtLayer, TxtCol, TxtAtt, 1, DrwTxtStyle, 1)
+                                WK_VBA = TextPlot(wf_SCoordXY, str_DAN, wf_TxtH, 0, TxtLayer, TxtCol, TxtAtt, 1, DrwTxtStyle, 1)
                             Else
                                 ' In UCS mode the text is created at the origin. The label shift
                                 ' is taken out of the point and passed separately to
                                 ' TxtObj_Change_UcsDirection.
-                                WK_VBA = TextPlot(m_LineBasePoint, str_DAN, wf_BunShift, 0, TxtLayer, TxtCol, TxtAtt, 1, DrwTxtStyle, 1)
+                                WK_VBA = TextPlot(m_LineBasePoint, str_DAN, wf_TxtH, 0, TxtLayer, TxtCol, TxtAtt, 1, DrwTxtStyle, 1)
                                 wf_SCoordXY(0) = wf_SCoordXY(0) - Shift_X
                                 wf_SCoordXY(1) = wf_SCoordXY(1) - Shift_Y
                                 TxtObj_Change_UcsDirection(WK_VBA, wf_SCoordXY, Shift_X, Shift_Y, m_WcsDCM, m_UcsDCM)
